@@ -402,14 +402,14 @@ Partial Friend Class Form1
     ''' Activation, entry and focus all restart the 50 ms refresh timer if it is not already
     ''' running.
     ''' </summary>
-    Private Sub Form1_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Form1_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         On Error Resume Next
         If RefreshTimer.Enabled = False Then
             RefreshTimer.Interval = 50
             RefreshTimer.Enabled = True
         End If
     End Sub
-    Private Sub Form1_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Form1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Enter
         If RefreshTimer.Enabled = False Then
             RefreshTimer.Interval = 50
             RefreshTimer.Enabled = True
@@ -420,7 +420,7 @@ Partial Friend Class Form1
     ''' about 150 ms at most. Both workers are then asked to cancel, and closing goes on without
     ''' waiting for them.
     ''' </summary>
-    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         On Error Resume Next
         Dim T As Integer = -1
         If regi.Text2Speaklock = "true" Then
@@ -443,7 +443,7 @@ Partial Friend Class Form1
         End If
         Err.Clear()
     End Sub
-    Private Sub Form1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Form1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
         On Error Resume Next
         If RefreshTimer.Enabled = False Then
             RefreshTimer.Interval = 50
@@ -451,7 +451,7 @@ Partial Friend Class Form1
         End If
         Err.Clear()
     End Sub
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         On Error Resume Next
         ' Default window size of 640 by 400, used when the saved size is under 200 on either side.
         Dim mysize As System.Drawing.Point
@@ -541,7 +541,7 @@ Partial Friend Class Form1
 
         Err.Clear()
     End Sub
-    Private Sub Form1_Resize(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub Form1_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize
         On Error Resume Next
         If Form1_ResizeLock = False Then
             Form1_ResizeLock = True

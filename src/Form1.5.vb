@@ -348,7 +348,7 @@ Partial Friend Class Form1
                 If File.Exists(CurrentFile.Text) Or CurrentFile.Text = "mem" Then
                     SaveFileDialog1.Title = translate.translateit("Define Image Filename")
                     SaveFileDialog1.FileName = Split(CurrentFile.Text, "\")(UBound(Split(CurrentFile.Text, "\")))
-                    SaveFileDialog1.InitialDirectory = Left(CurrentFile.Text, InStrRev(CurrentFile.Text, "\"))
+                    SaveFileDialog1.InitialDirectory = Strings.Left(CurrentFile.Text, InStrRev(CurrentFile.Text, "\"))
                     SaveFileDialog1.FileName = Split(SaveFileDialog1.FileName, ".")(0) + "_" + CStr(PrintPage)
                     SaveFileDialog1.DefaultExt = "pdf"
                     SaveFileDialog1.Filter = "PDF (*.pdf)|*.pdf|Image Files(*.bmp;*.jpg;*.gif;*.tiff;*.tif;*.fax;*.jpeg;*.png;*.wmf;*.emf;*.html)|*.bmp;*.jpg;*.gif;*.tiff;*.tif;*.fax;*.jpeg;*.png;*.wmf;*.emf;*.html"
@@ -644,7 +644,7 @@ Partial Friend Class Form1
             OpenFileDialog1.FileName = CurrentFile.Text
         Else
             OpenFileDialog1.FileName = Split(CurrentFile.Text, "\")(UBound(Split(CurrentFile.Text, "\")))
-            OpenFileDialog1.InitialDirectory = Left(CurrentFile.Text, InStrRev(CurrentFile.Text, "\"))
+            OpenFileDialog1.InitialDirectory = Strings.Left(CurrentFile.Text, InStrRev(CurrentFile.Text, "\"))
         End If
         OpenFileDialog1.Filter = translate.translateit("Documents") + " (*.pdf;*.bmp;*.jpg;*.gif;*.tiff;*.tif;*.fax;*.jpeg;*.png;*.wmf;*.emf)|*.pdf;*.bmp;*.jpg;*.gif;*.tiff;*.tif;*.fax;*.jpeg;*.png;*.wmf;*.emf"
         OpenFileDialog1.FilterIndex = 1
@@ -768,7 +768,7 @@ Partial Friend Class Form1
             OpenFileDialog1.FileName = CurrentFile.Text
         Else
             OpenFileDialog1.FileName = Split(CurrentFile.Text, "\")(UBound(Split(CurrentFile.Text, "\")))
-            OpenFileDialog1.InitialDirectory = Left(CurrentFile.Text, InStrRev(CurrentFile.Text, "\"))
+            OpenFileDialog1.InitialDirectory = Strings.Left(CurrentFile.Text, InStrRev(CurrentFile.Text, "\"))
         End If
         OpenFileDialog1.Filter = translate.translateit("Documents") + " (*.pdf;*.bmp;*.jpg;*.gif;*.tiff;*.tif;*.fax;*.jpeg;*.png;*.wmf;*.emf)|*.pdf;*.bmp;*.jpg;*.gif;*.tiff;*.tif;*.fax;*.jpeg;*.png;*.wmf;*.emf"
         OpenFileDialog1.FilterIndex = 1

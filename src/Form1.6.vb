@@ -710,7 +710,7 @@ ende12:
         If InStr(CurrentFile.Text, "\") = 0 Then
             If Trim(CurrentFile.Text) = "" Then
                 If InStr(My.Settings.LastPDFPath, "\") > 0 Then
-                    OpenFileDialog1.InitialDirectory = Left(My.Settings.LastPDFPath, Len(My.Settings.LastPDFPath) - Len(My.Settings.LastPDFPath))
+                    OpenFileDialog1.InitialDirectory = Strings.Left(My.Settings.LastPDFPath, Len(My.Settings.LastPDFPath) - Len(My.Settings.LastPDFPath))
                 Else
                     OpenFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                 End If
@@ -718,7 +718,7 @@ ende12:
         Else
             ' The dialog opens in the current document's folder, keeping the trailing backslash.
             ' Example: "folder\sub\a.pdf" gives "folder\sub\".
-            OpenFileDialog1.InitialDirectory = Left(CurrentFile.Text, InStrRev(CurrentFile.Text, "\"))
+            OpenFileDialog1.InitialDirectory = Strings.Left(CurrentFile.Text, InStrRev(CurrentFile.Text, "\"))
         End If
         OpenFileDialog1.FileName = ""
 

@@ -53,6 +53,17 @@ Partial Friend Class Form1
     Private Declare Sub DragFinish Lib "shell32.dll" Alias "DragFinish" _
     (ByVal hdrop As IntPtr)
     ''' <summary>
+    ''' DragAcceptFiles registers the window as a target for files dropped from the shell.
+    ''' </summary>
+    Private Declare Sub DragAcceptFiles Lib "shell32.dll" Alias "DragAcceptFiles" _
+    (ByVal hwnd As IntPtr, ByVal fAccept As Boolean)
+    Private components As System.ComponentModel.IContainer
+    Private PrintDocument As System.Drawing.Printing.PrintDocument
+    Private VStepSize As Integer
+    Private SelectionBox As RectangleF
+    Private SelectionLocation As Point
+    Private ReadOnly translate As New translate
+    ''' <summary>
     ''' WndProcLock stops this block from running again while it is already running. The block runs
     ''' only when all three flags are clear.
     ''' </summary>
