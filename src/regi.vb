@@ -18,7 +18,7 @@ Public Module regi
     ''' <summary>Full path of the running program.</summary>
     Public ReadOnly Property AppFilePath() As String
         Get
-            Return Reflection.Assembly.GetEntryAssembly().Location
+            Return GetType(regi).Assembly.Location
         End Get
     End Property
 
