@@ -4,7 +4,8 @@
 set -eo pipefail
 cd "$(dirname "$0")"
 packages="mono-devel libmono-system-windows-forms4.0-cil libgdiplus fonts-dejavu-core xvfb x11-utils
-    poppler-utils espeak-ng cups cups-client cups-bsd printer-driver-cups-pdf gcc"
+    poppler-utils espeak-ng cups cups-client cups-bsd printer-driver-cups-pdf gcc
+    imagemagick xdotool"
 missing=$(for p in $packages; do dpkg -s "$p" >/dev/null 2>&1 || echo "$p"; done)
 if [ -n "$missing" ]; then
     apt-get update -qq

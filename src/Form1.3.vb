@@ -368,9 +368,9 @@ Partial Friend Class Form1
         Try
             If myNode.Page > 0 Then
                 PdfControl1.DrawPDF(myNode.Page, CurrentFile.Text)
-                ' The counter shows Page + 1, so node page 4 is drawn with DrawPDF(4) and shown as
-                ' "Page 5 of N".
-                Pages.Text = translateit("Page") & " " & myNode.Page + 1 & " " & translateit("of") & " " & PdfControl1.Pages
+                ' The counter shows the page drawn: node page 4 is drawn with DrawPDF(4) and shown as
+                ' "Page 4 of N".
+                Pages.Text = translateit("Page") & " " & myNode.Page & " " & translateit("of") & " " & PdfControl1.Pages
                 PrintPage = myNode.Page
                 CurrentPage = myNode.Page
                 PDF_Bookmarks.Select_Node = myNode

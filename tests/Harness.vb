@@ -77,9 +77,13 @@ Friend Module Ui
 
     ''' <summary>Answers a file dialog once it shows: types Path and presses Open/Save, or Cancel when Path is Nothing.</summary>
     Public Function FileAnswer(ByVal Dialog As FileDialog, ByVal Path As String) As Func(Of Boolean)
+        Dim Seen As DateTime = DateTime.MaxValue
         Return Function()
                    Dim Shown As Form = TryCast(Field(Dialog, "form"), Form)
                    If Shown Is Nothing OrElse Not Shown.Visible Then Return False
+                   ' Mono's file dialog builds its thumbnails on a thread that fails if the dialog closes first.
+                   If Seen = DateTime.MaxValue Then Seen = DateTime.Now
+                   If DateTime.Now < Seen.AddSeconds(1.5) Then Return False
                    If Path Is Nothing Then
                        DirectCast(Field(Dialog, "cancelButton"), Button).PerformClick()
                    Else
@@ -130,9 +134,9 @@ Friend Module Ui
 
     ''' <summary>A Form1 started as the program starts it, with these command-line arguments.</summary>
     Public Function StartForm(ByVal ParamArray Args As String()) As Form1
-        Dim App As Object = CyleNix.My.MyProject.Application
-        App.GetType().GetProperty("InternalCommandLine", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(App, New ObjectModel.ReadOnlyCollection(Of String)(Args))
         Dim Form As Form1 = Run(Function()
+                                    Dim App As Object = CyleNix.My.MyProject.Application
+                                    App.GetType().GetProperty("InternalCommandLine", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(App, New ObjectModel.ReadOnlyCollection(Of String)(Args))
                                     Dim Created As New Form1()
                                     Created.Show()
                                     Return Created

@@ -77,7 +77,7 @@ Namespace SelravioPDFClass
             End Get
             Set(ByVal value As Byte())
                 Doc.PDFVariant = value
-                CurrentPage = Math.Min(Math.Max(CurrentPage, 1), Doc.Pages)
+                CurrentPage = Math.Min(CurrentPage, Doc.Pages)
             End Set
         End Property
 
@@ -294,7 +294,7 @@ Namespace SelravioPDFClass
 
         Protected Overrides Sub OnMouseDoubleClick(ByVal e As MouseEventArgs)
             MyBase.OnMouseDoubleClick(e)
-            If Doc.Pages = 0 Then RaiseEvent PDF_DoubeClickOnEmptyDoc(Me, e)
+            If Doc.PDFFile = "" Then RaiseEvent PDF_DoubeClickOnEmptyDoc(Me, e)
         End Sub
 
         Protected Overrides Sub OnMouseEnter(ByVal e As EventArgs)

@@ -90,11 +90,13 @@ Namespace SelravioPDFClass
             If Bytes Is Nothing OrElse Bytes.Length < 10 Then Exit Sub
             OriginalBytes = Bytes
             Dim Doc As PdfDocument = Nothing
-            Try
-                Doc = PdfReader.Open(New System.IO.MemoryStream(Bytes), PdfDocumentOpenMode.Modify)
-            Catch ex As Exception
-                If Not IsEncrypted(Bytes) Then Exit Sub
-                Encrypted = True
+            If IsReadable(Bytes) Then
+                Try
+                    Doc = PdfReader.Open(New System.IO.MemoryStream(Bytes), PdfDocumentOpenMode.Modify)
+                Catch ex As Exception
+                    Exit Sub
+                End Try
+            ElseIf Encrypted Then
                 Dim Pass As String = PDFPass
                 Do
                     Doc = OpenEncrypted(Bytes, Pass)
@@ -105,7 +107,9 @@ Namespace SelravioPDFClass
                 If Doc Is Nothing Then Exit Sub
                 PDFPass = Pass
                 Password = Pass
-            End Try
+            Else
+                Exit Sub
+            End If
             Try
                 Using Doc
                     Dim Count As Integer = Doc.PageCount
@@ -115,13 +119,15 @@ Namespace SelravioPDFClass
             End Try
         End Sub
 
-        Private Shared Function IsEncrypted(ByVal Bytes As Byte()) As Boolean
+        ''' <summary>True when PdfPig reads the bytes as a document with pages; sets Encrypted when it needs a password.</summary>
+        Private Function IsReadable(ByVal Bytes As Byte()) As Boolean
             Try
                 Using Pig As PigDocument = PigDocument.Open(Bytes)
+                    Return Pig.NumberOfPages > 0
                 End Using
-                Return False
             Catch ex As Exception
-                Return ex.GetType().Name.Contains("Password") Or ex.Message.ToLower().Contains("password")
+                Encrypted = ex.GetType().Name.Contains("Password") Or ex.Message.ToLower().Contains("password")
+                Return False
             End Try
         End Function
 
@@ -216,7 +222,7 @@ Namespace SelravioPDFClass
         Friend Shared Function ToXImage(ByVal Picture As Image) As XImage
             Dim Png As New System.IO.MemoryStream()
             Using Copy As New Bitmap(Picture)
-                Copy.SetResolution(Picture.HorizontalResolution, Picture.VerticalResolution)
+                If Picture.HorizontalResolution > 1 And Picture.VerticalResolution > 1 Then Copy.SetResolution(Picture.HorizontalResolution, Picture.VerticalResolution)
                 Copy.Save(Png, ImageFormat.Png)
             End Using
             Png.Position = 0
@@ -251,8 +257,7 @@ Namespace SelravioPDFClass
             System.IO.Directory.CreateDirectory(Folder)
             Try
                 System.IO.File.WriteAllBytes(System.IO.Path.Combine(Folder, "doc.pdf"), Data)
-                Dim Start As New ProcessStartInfo("pdftoppm", "-f " & Page & " -l " & Page & " " & Scale & " -png -singlefile doc.pdf page")
-                Start.WorkingDirectory = Folder
+                Dim Start As New ProcessStartInfo("pdftoppm", "-f " & Page & " -l " & Page & " " & Scale & " -png -singlefile """ & System.IO.Path.Combine(Folder, "doc.pdf") & """ """ & System.IO.Path.Combine(Folder, "page") & """")
                 Start.UseShellExecute = False
                 Start.CreateNoWindow = True
                 Using Run As Process = Process.Start(Start)
