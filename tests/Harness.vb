@@ -102,7 +102,7 @@ Friend Module Ui
                        Dim Buttons As New List(Of Button)
                        Dim Texts As New List(Of String)
                        Collect(Box, Buttons, Texts)
-                       LastDialogText = Box.Text & vbLf & String.Join(vbLf, Texts)
+                       LastDialogText = Box.Text & vbLf & String.Join(vbLf, Texts) & vbLf & CStr(Field(Box, "msgbox_text"))
                        For Each Control As Control In AllControls(Box)
                            If TypeOf Control Is TextBox AndAlso Text IsNot Nothing Then Control.Text = Text
                        Next
