@@ -65,6 +65,11 @@ Friend Module Ui
         Pump.EndInvoke(Done)
     End Sub
 
+    ''' <summary>A field of an object, private ones included, looked up through its base classes.</summary>
+    Public Function FieldOf(ByVal Target As Object, ByVal Name As String) As Object
+        Return Field(Target, Name)
+    End Function
+
     Private Function Field(ByVal Target As Object, ByVal Name As String) As Object
         Dim Type As Type = Target.GetType()
         Do While Type IsNot Nothing

@@ -377,8 +377,9 @@ Namespace SelravioPDFClass
                             End Function)
         End Function
 
-        ''' <summary>A file attachment annotation on the page, at PageMenuPos when UseMenuPosition is set, else top left.</summary>
+        ''' <summary>A file attachment annotation on the page (below 1: the page shown), at PageMenuPos when UseMenuPosition is set, else top left.</summary>
         Public Function EmbedFile(ByVal File As String, ByVal Page As Integer) As Boolean
+            If Page < 1 Then Page = CurrentPage
             If Not ValidPage(Page) Then Return False
             Dim Content As Byte()
             Try
