@@ -56,31 +56,63 @@ Namespace HostStandIns
         End Sub
     End Class
 
+    ''' <summary>
+    ''' A voice without a sound device: espeak-ng writes the speech to a WAV file, and the voice counts as
+    ''' speaking for as long as that audio lasts. A purge stops it and leaves a .stopped mark beside it.
+    ''' </summary>
     <ProgId("SAPI.spvoice")>
     Public Class SpVoice
         Private Shared Speaking As Process
+        Private Shared Current As String = ""
+        Private Shared Until As DateTime = DateTime.MaxValue
         Private Shared Count As Integer = 0
 
         ''' <summary>Flag 1 speaks asynchronously; flag 2 first stops what is speaking.</summary>
         Public Function Speak(ByVal Text As String, Optional ByVal Flags As Integer = 0) As Integer
             SyncLock GetType(SpVoice)
-                If (Flags And 2) <> 0 AndAlso Speaking IsNot Nothing AndAlso Not Speaking.HasExited Then Speaking.Kill()
+                If (Flags And 2) <> 0 AndAlso Speaking IsNot Nothing Then
+                    If Not Speaking.HasExited Then Speaking.Kill()
+                    System.IO.File.WriteAllText(Current & ".stopped", "")
+                    Speaking = Nothing
+                End If
                 If Trim(Text) = "" Then Return 0
                 Count += 1
-                Dim Name As String = System.IO.Path.Combine(Folder("speech"), DateTime.Now.ToString("yyyyMMdd-HHmmss-") & Count)
-                System.IO.File.WriteAllText(Name & ".txt", Text)
-                Dim Start As New ProcessStartInfo("espeak-ng", "-w """ & Name & ".wav"" -f """ & Name & ".txt""")
+                Current = System.IO.Path.Combine(Folder("speech"), DateTime.Now.ToString("yyyyMMdd-HHmmss-") & Count.ToString("0000"))
+                System.IO.File.WriteAllText(Current & ".txt", Text)
+                Dim Start As New ProcessStartInfo("espeak-ng", "-w """ & Current & ".wav"" -f """ & Current & ".txt""")
                 Start.UseShellExecute = False
                 Speaking = Process.Start(Start)
+                Until = DateTime.MaxValue
             End SyncLock
-            If (Flags And 1) = 0 Then Speaking.WaitForExit()
+            If (Flags And 1) = 0 Then WaitUntilDone(-1)
             Return 0
         End Function
 
-        ''' <summary>True once nothing is speaking any more, waiting at most Milliseconds.</summary>
+        ''' <summary>True once nothing is speaking any more, waiting at most Milliseconds (-1: no limit).</summary>
         Public Function WaitUntilDone(ByVal Milliseconds As Integer) As Boolean
-            Dim Running As Process = Speaking
-            Return Running Is Nothing OrElse Running.WaitForExit(Milliseconds)
+            Dim Limit As DateTime = If(Milliseconds < 0, DateTime.MaxValue, DateTime.Now.AddMilliseconds(Milliseconds))
+            Do
+                SyncLock GetType(SpVoice)
+                    If Speaking Is Nothing Then Return True
+                    If Speaking.HasExited And Until = DateTime.MaxValue Then Until = DateTime.Now.Add(AudioLength(Current & ".wav"))
+                    If DateTime.Now >= Until Then
+                        Speaking = Nothing
+                        Return True
+                    End If
+                End SyncLock
+                If DateTime.Now >= Limit Then Return False
+                Threading.Thread.Sleep(20)
+            Loop
+        End Function
+
+        ''' <summary>How long the audio of a WAV file plays (its data bytes over the bytes per second of its header).</summary>
+        Private Shared Function AudioLength(ByVal Wav As String) As TimeSpan
+            Try
+                Dim Bytes As Byte() = System.IO.File.ReadAllBytes(Wav)
+                Return TimeSpan.FromSeconds((Bytes.Length - 44) / BitConverter.ToInt32(Bytes, 28))
+            Catch ex As Exception
+                Return TimeSpan.Zero
+            End Try
         End Function
     End Class
 End Namespace
