@@ -20,13 +20,23 @@ dotnet build -nologo -v q tests/CyleNix.Tests.vbproj
 source stubs/host-services.sh
 export CYLENIX_HOST_OUT="$(mktemp -d)"
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
+# One runner process per test class. libgdiplus (Mono's System.Drawing) now and then aborts the
+# whole process in native font code (a fontconfig double free), and Mono's crash report may then
+# hang it (the timeout ends it). A class whose process ends without its summary is run once more,
+# and counts as failed if that happens again.
 set +e
-mono "$runner" tests/bin/CyleNix.Tests.dll -noshadow -parallel none | tee /tmp/cylenix-tests.log
-status=${PIPESTATUS[0]}
-summary=$(grep -E 'Total: [0-9]+' /tmp/cylenix-tests.log | tail -1)
-total=$(sed -E 's/.*Total: ([0-9]+).*/\1/' <<<"$summary")
-failed=$(sed -E 's/.*Failed: ([0-9]+).*/\1/' <<<"$summary")
-errors=$(sed -E 's/.*Errors: ([0-9]+).*/\1/' <<<"$summary")
-skipped=$(sed -E 's/.*Skipped: ([0-9]+).*/\1/' <<<"$summary")
-echo "$((${total:-0} - ${failed:-0} - ${skipped:-0})) passed, $((${failed:-0} + ${errors:-0})) failed"
-[ -n "$summary" ] && exit $status || exit 1
+passed=0; failed=0
+for class in $(sed -n 's/^Public Class \([A-Za-z]*\).*/\1/p' tests/*.vb); do
+    for try in 1 2; do
+        timeout -k 10 300 mono "$runner" tests/bin/CyleNix.Tests.dll -noshadow -parallel none -class "CyleNix.Tests.$class" 2>&1 | tee /tmp/cylenix-tests.log
+        summary=$(grep -E 'Total: [0-9]+' /tmp/cylenix-tests.log | tail -1)
+        [ -n "$summary" ] && break
+        echo "== $class: the test process ended without a summary (try $try)"
+    done
+    if [ -z "$summary" ]; then failed=$((failed + 1)); continue; fi
+    count() { sed -E "s/.*$1: ([0-9]+).*/\1/" <<<"$summary"; }
+    passed=$((passed + $(count Total) - $(count Failed) - $(count Errors) - $(count Skipped)))
+    failed=$((failed + $(count Failed) + $(count Errors)))
+done
+echo "$passed passed, $failed failed"
+[ "$failed" -eq 0 ] && [ "$passed" -gt 0 ]

@@ -613,7 +613,7 @@ Partial Friend Class Form1
         If PdfControl1.Focused = False Then PdfControl1.Focus()
         ' With no thumbnails yet, a click builds them. Turning Cleanup off and on again restarts
         ' its 10-second countdown, as in the handlers below.
-        If Thumps(0) Is Nothing Then
+        If Thumps Is Nothing OrElse Thumps(0) Is Nothing Then
             MakeThumbs()
             Cleanup.Enabled = False
             Cleanup.Interval = 10000

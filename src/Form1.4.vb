@@ -704,7 +704,7 @@ Partial Friend Class Form1
     Private Sub Panel1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel1.DoubleClick
         FromTimer = "true"
         If CurrentFile.Text = "" Then Exit Sub
-        If Thumps(0) Is Nothing Then
+        If Thumps Is Nothing OrElse Thumps(0) Is Nothing Then
             MakeThumbs()
         End If
         Err.Clear()

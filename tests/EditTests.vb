@@ -1,14 +1,5 @@
-Imports System.Reflection
-
 ''' <summary>Jobs 16 to 21, 29 and 30: the page edits of the Document, Page>Edit, context and selection menus.</summary>
 Public Class EditTests
-
-    ''' <summary>A window showing a document whose pages say "Page 1" ... "Page N".</summary>
-    Private Shared Function Editing(ByVal Name As String, ByVal Pages As Integer) As Form1
-        Dim Form As Form1 = StartForm(MakePdf(Name, Pages))
-        Assert.True(WaitFor(Function() Form.Pages.Text = "Page 1 of " & Pages))
-        Return Form
-    End Function
 
     ''' <summary>The first words of each page of the working document ("1", "2", ... or "" for a blank page).</summary>
     Private Shared Function Order(ByVal Form As Form1) As String
@@ -18,28 +9,13 @@ Public Class EditTests
         End Using
     End Function
 
-    Private Shared Sub Raise(ByVal Target As Control, ByVal Method As String, ByVal Args As EventArgs)
-        Target.GetType().GetMethod(Method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Target, {Args})
-    End Sub
-
-    ''' <summary>Right-clicks the thumbnail of a page, which opens the page menu for that page.</summary>
-    Private Shared Sub RightClickThumbnail(ByVal Form As Form1, ByVal Page As Integer)
-        Assert.True(WaitFor(Function() Form.Panel1.Controls.OfType(Of SelravioPDFClass.MyPictureBox)().Count() >= Page))
-        Run(Sub()
-                Dim Thumb = Form.Panel1.Controls.OfType(Of SelravioPDFClass.MyPictureBox)().First(Function(T) T.Name = CStr(Page - 1))
-                Raise(Thumb, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
-                Raise(Thumb, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
-            End Sub)
-        Assert.True(WaitFor(Function() Form.PageMenu.Visible))
-    End Sub
-
     Private Shared Sub Go(ByVal Form As Form1, ByVal Page As Integer)
         Run(Sub() Form.PdfControl1.DrawPDF(Page, ""))
     End Sub
 
     <Fact>
     Public Sub AppendAndInsertDocumentsAndImages()
-        Dim Form As Form1 = Editing("base.pdf", 2)
+        Dim Form As Form1 = OpenedForm(MakePdf("base.pdf", 2), 2)
         Dim Extra As String = MakePdf("extra.pdf", 1)
         Dim Picture As String = PathOf("insert.png")
         Using Image As New Bitmap(120, 80)
@@ -58,7 +34,7 @@ Public Class EditTests
             RightClickThumbnail(Form, 3)
             WithDialogs(Sub() Form.InsertDocumentToolStripMenuItem1.PerformClick(), FileAnswer(Form.OpenFileDialog1, Extra))
             Assert.Equal("1,-,2,1,1", Order(Form))
-            Assert.True(WaitFor(Function() Form.Panel1.Controls.OfType(Of SelravioPDFClass.MyPictureBox)().Where(Function(T) T.Image IsNot Nothing).Count() = 5))
+            Assert.True(WaitFor(Function() Thumbnails(Form).Where(Function(T) T.Image IsNot Nothing).Count() = 5))
         Finally
             CloseForm(Form)
         End Try
@@ -66,7 +42,7 @@ Public Class EditTests
 
     <Fact>
     Public Sub AttachmentsFromEachMenuAndTheFailureBox()
-        Dim Form As Form1 = Editing("attach.pdf", 2)
+        Dim Form As Form1 = OpenedForm(MakePdf("attach.pdf", 2), 2)
         Dim Note As String = PathOf("note.txt")
         File.WriteAllText(Note, "attached")
         Try
@@ -92,15 +68,15 @@ Public Class EditTests
 
     <Fact>
     Public Sub NewPagesAreAppendedAndInserted()
-        Dim Form As Form1 = Editing("blank.pdf", 2)
+        Dim Form As Form1 = OpenedForm(MakePdf("blank.pdf", 2), 2)
         Try
             Run(Sub() Form.AppendNewPageToolStripMenuItem.PerformClick())
             Assert.Equal("1,2,-", Order(Form))
-            Assert.True(WaitFor(Function() Form.Panel1.Controls.OfType(Of SelravioPDFClass.MyPictureBox)().Where(Function(T) T.Image IsNot Nothing).Count() = 3))
+            Assert.True(WaitFor(Function() Thumbnails(Form).Where(Function(T) T.Image IsNot Nothing).Count() = 3))
             Go(Form, 2)
             Run(Sub() Form.InsertNewPageToolStripMenuItem1.PerformClick())
             Assert.Equal("1,-,2,-", Order(Form))
-            Assert.True(WaitFor(Function() Form.Panel1.Controls.OfType(Of SelravioPDFClass.MyPictureBox)().Where(Function(T) T.Image IsNot Nothing).Count() = 4))
+            Assert.True(WaitFor(Function() Thumbnails(Form).Where(Function(T) T.Image IsNot Nothing).Count() = 4))
         Finally
             CloseForm(Form)
         End Try
@@ -108,7 +84,7 @@ Public Class EditTests
 
     <Fact>
     Public Sub DeletePageFromMenuAndContextMenu()
-        Dim Form As Form1 = Editing("delete.pdf", 4)
+        Dim Form As Form1 = OpenedForm(MakePdf("delete.pdf", 4), 4)
         Try
             Go(Form, 2)
             Run(Sub() Form.DeleteToolStripMenuItem.PerformClick())
@@ -117,7 +93,7 @@ Public Class EditTests
             RightClickThumbnail(Form, 3)
             Run(Sub() Form.DeleteToolStripMenuItem1.PerformClick())
             Assert.Equal("1,3", Order(Form))
-            Assert.True(WaitFor(Function() Form.Panel1.Controls.OfType(Of SelravioPDFClass.MyPictureBox)().Where(Function(T) T.Image IsNot Nothing).Count() = 2))
+            Assert.True(WaitFor(Function() Thumbnails(Form).Where(Function(T) T.Image IsNot Nothing).Count() = 2))
             Assert.Equal(Keys.Delete, Run(Function() Form.DeleteToolStripMenuItem.ShortcutKeys))
         Finally
             CloseForm(Form)
@@ -126,7 +102,7 @@ Public Class EditTests
 
     <Fact>
     Public Sub MovePagesUpDownAndToANumber()
-        Dim Form As Form1 = Editing("move.pdf", 4)
+        Dim Form As Form1 = OpenedForm(MakePdf("move.pdf", 4), 4)
         Try
             Run(Sub() Form.MovePageUpToolStripMenuItem.PerformClick())
             Assert.Equal("1,2,3,4", Order(Form))
@@ -153,7 +129,7 @@ Public Class EditTests
 
     <Fact>
     Public Sub RotatePagesLeftAndRight()
-        Dim Form As Form1 = Editing("rotate.pdf", 2)
+        Dim Form As Form1 = OpenedForm(MakePdf("rotate.pdf", 2), 2)
         Try
             Run(Sub() Form.RotateRightToolStripMenuItem.PerformClick())
             Go(Form, 2)
@@ -167,19 +143,9 @@ Public Class EditTests
         End Try
     End Sub
 
-    ''' <summary>Drags a selection rectangle (view pixels) over the shown page; the selection menu opens.</summary>
-    Private Shared Sub SelectArea(ByVal Form As Form1, ByVal Area As Rectangle)
-        Run(Sub()
-                Raise(Form.PdfControl1, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, Area.Left, Area.Top, 0))
-                Raise(Form.PdfControl1, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, Area.Right, Area.Bottom, 0))
-                Raise(Form.PdfControl1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, Area.Right, Area.Bottom, 0))
-            End Sub)
-        Assert.True(WaitFor(Function() Form.SelectionMenu.Visible))
-    End Sub
-
     <Fact>
     Public Sub ImagesGoIntoTheSelectedRectangle()
-        Dim Form As Form1 = Editing("images.pdf", 1)
+        Dim Form As Form1 = OpenedForm(MakePdf("images.pdf", 1), 1)
         Dim Picture As String = PathOf("stamp.png")
         Using Image As New Bitmap(400, 200)
             Image.SetResolution(72, 72)
@@ -211,7 +177,7 @@ Public Class EditTests
 
     <Fact>
     Public Sub RichTextGoesIntoThePage()
-        Dim Form As Form1 = Editing("richtext.pdf", 2)
+        Dim Form As Form1 = OpenedForm(MakePdf("richtext.pdf", 2), 2)
         Try
             SelectArea(Form, New Rectangle(60, 250, 200, 60))
             Run(Sub() Form.AddRichTextToolStripMenuItem.PerformClick())

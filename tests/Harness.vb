@@ -154,6 +154,43 @@ Friend Module Ui
         Return CInt(Field(Form.PdfControl1, "CurrentPage"))
     End Function
 
+    ''' <summary>A Form1 started with a file on its command line, once it shows a page of its Pages.</summary>
+    Public Function OpenedForm(ByVal File As String, ByVal Pages As Integer) As Form1
+        Dim Form As Form1 = StartForm(File)
+        Assert.True(WaitFor(Function() Form.PdfControl1.CurrentFile = File And Form.Pages.Text.EndsWith(" of " & Pages)))
+        Return Form
+    End Function
+
+    ''' <summary>Calls a control's own protected event method (OnClick, OnMouseDown ...), as a real input would.</summary>
+    Public Sub Raise(ByVal Target As Control, ByVal Method As String, ByVal Args As EventArgs)
+        Target.GetType().GetMethod(Method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Target, {Args})
+    End Sub
+
+    Public Function Thumbnails(ByVal Form As Form1) As List(Of SelravioPDFClass.MyPictureBox)
+        Return Form.Panel1.Controls.OfType(Of SelravioPDFClass.MyPictureBox)().ToList()
+    End Function
+
+    ''' <summary>Right-clicks the thumbnail of a page, which opens the page menu for that page.</summary>
+    Public Sub RightClickThumbnail(ByVal Form As Form1, ByVal Page As Integer)
+        Assert.True(WaitFor(Function() Thumbnails(Form).Count >= Page))
+        Run(Sub()
+                Dim Thumb = Thumbnails(Form).First(Function(T) T.Name = CStr(Page - 1))
+                Raise(Thumb, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
+                Raise(Thumb, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
+            End Sub)
+        Assert.True(WaitFor(Function() Form.PageMenu.Visible))
+    End Sub
+
+    ''' <summary>Drags a selection rectangle (view pixels) over the shown page; the selection menu opens.</summary>
+    Public Sub SelectArea(ByVal Form As Form1, ByVal Area As Rectangle)
+        Run(Sub()
+                Raise(Form.PdfControl1, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, Area.Left, Area.Top, 0))
+                Raise(Form.PdfControl1, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, Area.Right, Area.Bottom, 0))
+                Raise(Form.PdfControl1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, Area.Right, Area.Bottom, 0))
+            End Sub)
+        Assert.True(WaitFor(Function() Form.SelectionMenu.Visible))
+    End Sub
+
     ''' <summary>Closes the form as the user does and waits for it to be gone.</summary>
     Public Sub CloseForm(ByVal Form As Form1)
         Run(Sub() If Not Form.IsDisposed Then Form.Close())

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports PdfSharp.Pdf
 Imports PdfSharp.Pdf.IO
 
@@ -26,12 +25,6 @@ Public Class HostTests
         Return String.Join(vbLf, Lines.Skip(Before))
     End Function
 
-    Private Shared Function Opened(ByVal File As String, ByVal Pages As Integer) As Form1
-        Dim Form As Form1 = StartForm(File)
-        Assert.True(WaitFor(Function() Form.Pages.Text = "Page 1 of " & Pages))
-        Return Form
-    End Function
-
     <Fact>
     Public Sub OutlookMailCarriesTheOpenDocument()
         Dim Outbox As String = HostFolder("outbox")
@@ -44,7 +37,7 @@ Public Class HostTests
             CloseForm(Form)
         End Try
         Dim Document As String = MakePdf("mailed.pdf", 1)
-        Form = Opened(Document, 1)
+        Form = OpenedForm(Document, 1)
         Try
             Dim Known As New HashSet(Of String)(Directory.GetDirectories(Outbox))
             Run(Sub() Form.OutlookMailToolStripMenuItem.PerformClick())
@@ -67,20 +60,14 @@ Public Class HostTests
 
     <Fact>
     Public Sub SpeakLoudReadsThePageOrTheSelection()
-        Dim Form As Form1 = Opened(MakePdf("spoken.pdf", 2), 2)
+        Dim Form As Form1 = OpenedForm(MakePdf("spoken.pdf", 2), 2)
         Try
             Run(Sub() Form.NextPageToolStripMenuItem.PerformClick())
             Dim Page = Spoken(Sub() Run(Sub() Form.SpeakToolStripMenuItem.PerformClick()))
             Assert.Contains("Page 2", Page.Single())
             Assert.Contains("Corner2", Page.Single())
             Assert.True(WaitFor(Function() CyleNix.regi.Text2Speaklock = "", 20000))
-            Run(Sub()
-                    Dim Control As Control = Form.PdfControl1
-                    For Each Step1 In {Tuple.Create("OnMouseDown", 2, 2), Tuple.Create("OnMouseMove", 250, 180), Tuple.Create("OnMouseUp", 250, 180)}
-                        Control.GetType().GetMethod(Step1.Item1, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Control, {New MouseEventArgs(MouseButtons.Left, 1, Step1.Item2, Step1.Item3, 0)})
-                    Next
-                End Sub)
-            Assert.True(WaitFor(Function() Form.SelectionMenu.Visible))
+            SelectArea(Form, New Rectangle(2, 2, 250, 180))
             Dim Region = Spoken(Sub() Run(Sub() Form.SpeakLoudToolStripMenuItem1.PerformClick()))
             Assert.Contains("Page 2", Region.Single())
             Assert.DoesNotContain("Corner2", Region.Single())
@@ -112,14 +99,11 @@ Public Class HostTests
     <Fact>
     Public Sub OpenInAdobeGetsThePageAndTheFile()
         Dim Document As String = MakePdf("reader.pdf", 3)
-        Dim Form As Form1 = Opened(Document, 3)
+        Dim Form As Form1 = OpenedForm(Document, 3)
         Try
             Run(Sub() Form.NextPageToolStripMenuItem.PerformClick())
             Assert.Equal("""/s"" ""/n"" ""/A"" ""page=2"" """ & Document & """", Recorded("AcroRd32", Sub() Run(Sub() Form.OpenInAdobeToolStripMenuItem.PerformClick())))
-            Run(Sub()
-                    Dim Control As Control = Form.PdfControl1
-                    Control.GetType().GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Control, {New MouseEventArgs(MouseButtons.Right, 1, 20, 20, 0)})
-                End Sub)
+            Run(Sub() Raise(Form.PdfControl1, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, 20, 20, 0)))
             Assert.True(WaitFor(Function() Form.PageMenu.Visible))
             Assert.Contains("""page=2""", Recorded("AcroRd32", Sub() Run(Sub() Form.OpenInAdobeToolStripMenuItem1.PerformClick())))
         Finally
@@ -143,7 +127,7 @@ Public Class HostTests
             Doc.Save(Linked)
         End Using
         AddWebLink(Linked)
-        Form = Opened(Linked, 1)
+        Form = OpenedForm(Linked, 1)
         Try
             If Not Run(Function() Form.ShowBookmarksToolStripMenuItem1.Checked) Then Run(Sub() Form.ShowBookmarksToolStripMenuItem1.PerformClick())
             Dim Tree As SelravioPDFClass.PDFBookMarks = Run(Function() Form.Panel1.Controls.OfType(Of SelravioPDFClass.PDFBookMarks)().FirstOrDefault())

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>Jobs 9 and 10: printing through the dialog and straight to the default printer (cups-pdf writes ~/PDF).</summary>
 Public Class PrintTests
 
@@ -22,27 +20,15 @@ Public Class PrintTests
         Return 0
     End Function
 
-    Private Shared Function Printing(ByVal Name As String, ByVal Pages As Integer) As Form1
-        Dim Form As Form1 = StartForm(MakePdf(Name, Pages))
-        Assert.True(WaitFor(Function() Form.Pages.Text = "Page 1 of " & Pages))
-        Return Form
-    End Function
-
     <Fact>
     Public Sub DocumentCurrentPageAndPrintPageGoToTheDefaultPrinter()
-        Dim Form As Form1 = Printing("straight.pdf", 3)
+        Dim Form As Form1 = OpenedForm(MakePdf("straight.pdf", 3), 3)
         Try
             Assert.Equal(3, PrintedPages(Sub() Run(Sub() Form.DocumentToolStripMenuItem.PerformClick())))
             Run(Sub() Form.NextPageToolStripMenuItem.PerformClick())
             Assert.Equal(1, PrintedPages(Sub() Run(Sub() Form.CurrentPageToolStripMenuItem.PerformClick())))
             Assert.Equal(1, PrintedPages(Sub() Run(Sub() Form.PrintToolStripMenuItem1.PerformClick())))
-            Assert.True(WaitFor(Function() Form.Panel1.Controls.OfType(Of SelravioPDFClass.MyPictureBox)().Count() = 3))
-            Run(Sub()
-                    Dim Thumb = Form.Panel1.Controls.OfType(Of SelravioPDFClass.MyPictureBox)().First(Function(T) T.Name = "2")
-                    For Each Method In {"OnMouseDown", "OnMouseUp"}
-                        Thumb.GetType().GetMethod(Method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Thumb, {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
-                    Next
-                End Sub)
+            RightClickThumbnail(Form, 3)
             Assert.Equal(1, PrintedPages(Sub() Run(Sub() Form.PrintPageToolStripMenuItem.PerformClick())))
         Finally
             CloseForm(Form)
@@ -71,7 +57,7 @@ Public Class PrintTests
 
     <Fact>
     Public Sub PrintDialogPrintsAllOrARangeAndCancelPrintsNothing()
-        Dim Form As Form1 = Printing("dialog.pdf", 4)
+        Dim Form As Form1 = OpenedForm(MakePdf("dialog.pdf", 4), 4)
         Try
             Assert.Equal(0, PrintedPages(Sub() WithDialogs(Sub() Form.PrintToolStripMenuItem.PerformClick(), PrintAnswer(Form.PrintDialog1, 0, 0, Cancel:=True)), 8))
             Assert.True(Run(Function() Form.PrintToolStripMenuItem.Enabled))

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>Jobs 2 to 8, 13, 23 to 25 and 31: opening, navigating, reading, copying and saving.</summary>
 Public Class ViewerTests
 
@@ -10,20 +8,6 @@ Public Class ViewerTests
     ''' <summary>The text of the page the view shows.</summary>
     Private Shared Function ShownText(ByVal Form As Form1) As String
         Return Run(Function() Form.PdfControl1.PageText(ViewPage(Form), 0, 0, 0, 0))
-    End Function
-
-    Private Shared Function OpenedForm(ByVal File As String, ByVal Pages As Integer) As Form1
-        Dim Form As Form1 = StartForm(File)
-        Assert.True(Opened(Form, Pages))
-        Return Form
-    End Function
-
-    Private Shared Sub Raise(ByVal Target As Control, ByVal Method As String, ByVal Args As EventArgs)
-        Target.GetType().GetMethod(Method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Target, {Args})
-    End Sub
-
-    Private Shared Function Thumbnails(ByVal Form As Form1) As List(Of SelravioPDFClass.MyPictureBox)
-        Return Form.Panel1.Controls.OfType(Of SelravioPDFClass.MyPictureBox)().ToList()
     End Function
 
     <Fact>
@@ -182,6 +166,7 @@ Public Class ViewerTests
             Run(Sub() Tree.SelectedNode = Tree.Nodes(2))
             Assert.Equal(3, ViewPage(Form))
             Assert.Equal("Page 3 of 3", Run(Function() Form.Pages.Text))
+            Run(Sub() Raise(Form.PdfControl1, "OnClick", EventArgs.Empty))
         Finally
             CloseForm(Form)
         End Try
@@ -225,24 +210,14 @@ Public Class ViewerTests
             Dim Whole As String = Run(Function() Clipboard.GetText())
             Assert.Contains("Page 2", Whole)
             Assert.Contains("Corner2", Whole)
-            SelectAndCopy(Form, New Rectangle(2, 2, 250, 180))
+            SelectArea(Form, New Rectangle(2, 2, 250, 180))
+            Run(Sub() Form.CopyToolStripMenuItem.PerformClick())
             Dim Region As String = Run(Function() Clipboard.GetText())
             Assert.Contains("Page 2", Region)
             Assert.DoesNotContain("Corner2", Region)
         Finally
             CloseForm(Form)
         End Try
-    End Sub
-
-    ''' <summary>Drags a rectangle (view pixels) over the page and picks Copy To Clipboard from the selection menu.</summary>
-    Private Shared Sub SelectAndCopy(ByVal Form As Form1, ByVal Area As Rectangle)
-        Run(Sub()
-                Raise(Form.PdfControl1, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, Area.Left, Area.Top, 0))
-                Raise(Form.PdfControl1, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, Area.Right, Area.Bottom, 0))
-                Raise(Form.PdfControl1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, Area.Right, Area.Bottom, 0))
-            End Sub)
-        Assert.True(WaitFor(Function() Form.SelectionMenu.Visible))
-        Run(Sub() Form.CopyToolStripMenuItem.PerformClick())
     End Sub
 
     <Fact>
