@@ -28,7 +28,8 @@ set +e
 passed=0; failed=0
 for class in $(sed -n 's/^Public Class \([A-Za-z]*\).*/\1/p' tests/*.vb); do
     for try in 1 2; do
-        timeout -k 10 300 mono "$runner" tests/bin/CyleNix.Tests.dll -noshadow -parallel none -class "CyleNix.Tests.$class" 2>&1 | tee /tmp/cylenix-tests.log
+        timeout -k 10 300 mono "$runner" tests/bin/CyleNix.Tests.dll -noshadow -parallel none -class "CyleNix.Tests.$class" > /tmp/cylenix-tests.log 2>&1
+        cat /tmp/cylenix-tests.log
         summary=$(grep -E 'Total: [0-9]+' /tmp/cylenix-tests.log | tail -1)
         [ -n "$summary" ] && break
         echo "== $class: the test process ended without a summary (try $try)"

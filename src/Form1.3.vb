@@ -283,6 +283,7 @@ Partial Friend Class Form1
 
                     If MakeThumpsLock <> "true" And UseBookmarks = False Then
                         FromTimer = ""
+                        FramePage = pageNumber - 1
                         MakeThumbs()
                     End If
 

@@ -154,10 +154,10 @@ Friend Module Ui
         Return CInt(Field(Form.PdfControl1, "CurrentPage"))
     End Function
 
-    ''' <summary>A Form1 started with a file on its command line, once it shows a page of its Pages.</summary>
+    ''' <summary>A Form1 started with a file on its command line, once it shows a page of its Pages and its thumbnails are made.</summary>
     Public Function OpenedForm(ByVal File As String, ByVal Pages As Integer) As Form1
         Dim Form As Form1 = StartForm(File)
-        Assert.True(WaitFor(Function() Form.PdfControl1.CurrentFile = File And Form.Pages.Text.EndsWith(" of " & Pages)))
+        Assert.True(WaitFor(Function() Form.PdfControl1.CurrentFile = File And Form.Pages.Text.EndsWith(" of " & Pages) And Not Form.BackgroundWorker1.IsBusy))
         Return Form
     End Function
 

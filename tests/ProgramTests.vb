@@ -5,8 +5,11 @@ Public Class ProgramTests
     Public Sub CommandLineFileOpens()
         Dim File As String = MakePdf("cmdline.pdf", 2)
         Using Program As Process = Launch(ProgramExe, File)
-            Assert.NotEqual("", FindWindow("Selravio PDF Viewer *" & File))
-            Program.Kill()
+            Try
+                Assert.NotEqual("", FindWindow("Selravio PDF Viewer *" & File))
+            Finally
+                Program.Kill()
+            End Try
         End Using
     End Sub
 
@@ -17,8 +20,12 @@ Public Class ProgramTests
         Using Program As Process = Launch(ProgramExe, "/p", File)
             Dim Box As String = FindWindow("License required")
             Assert.NotEqual("", Box)
-            Xdotool("key --window " & Box & " Return")
-            Assert.True(Program.WaitForExit(20000))
+            ' A click before the new box takes input is lost: click again then.
+            For Press As Integer = 1 To 3
+                ClickButton(Box, "OK")
+                If Program.WaitForExit(7000) Then Exit For
+            Next
+            Assert.True(Program.HasExited)
         End Using
         Pause(2000)
         Assert.Equal(Printed, PrintedCount())
@@ -28,9 +35,13 @@ Public Class ProgramTests
     Public Sub ExitKeyEndsTheProgram()
         Using Program As Process = Launch(ProgramExe)
             Dim Window As String = FindWindow("Selravio PDF")
-            Xdotool("windowfocus " & Window)
-            Xdotool("key ctrl+q")
-            Assert.True(Program.WaitForExit(20000))
+            ' A key pressed before the new window takes input is lost: press it again then.
+            For Press As Integer = 1 To 3
+                Xdotool("windowfocus " & Window)
+                Xdotool("key ctrl+q")
+                If Program.WaitForExit(7000) Then Exit For
+            Next
+            Assert.True(Program.HasExited)
         End Using
     End Sub
 
@@ -69,8 +80,11 @@ Public Class ProgramTests
             CloseForm(Form)
         End Try
         Using Program As Process = Launch(Copy)
-            Assert.NotEqual("", FindWindow("Selravio PDF Viewer *mem"))
-            Program.Kill()
+            Try
+                Assert.NotEqual("", FindWindow("Selravio PDF Viewer *mem"))
+            Finally
+                Program.Kill()
+            End Try
         End Using
     End Sub
 End Class

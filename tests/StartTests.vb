@@ -44,6 +44,8 @@ Public Class StartTests
     Public Sub ImportLicenseRefusesAPastedKey()
         Dim Form As Form1 = StartForm()
         Try
+            WithDialogs(Sub() Form.EnterLicenseToolStripMenuItem.PerformClick(), BoxAnswer(""))
+            Assert.True(Run(Function() Form.ToolStripSplitButton3.Visible))
             WithDialogs(Sub() Form.EnterLicenseToolStripMenuItem.PerformClick(), BoxAnswer("ABCD-EFGH-1234"))
             Run(Sub()
                     Assert.True(Form.ToolStripSplitButton3.Visible)
