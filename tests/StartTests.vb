@@ -56,4 +56,27 @@ Public Class StartTests
             CloseForm(Form)
         End Try
     End Sub
+    <Fact>
+    Public Sub MenusSpeakGermanToAGermanUserAndStayAsWrittenOtherwise()
+        Dim UserCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
+        Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("de-DE")
+        Dim Form As Form1 = StartForm()
+        Try
+            Run(Sub()
+                    Assert.Equal("Datei", Form.ToolStripSplitButton1.Text)
+                    Assert.Equal("Seite merken", Form.BookmarkPageToolStripMenuItem.Text)
+                    Assert.Equal("Selravio", Form.SelravioToolStripMenuItem.Text)
+                End Sub)
+        Finally
+            CloseForm(Form)
+        End Try
+        Threading.Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("fr-FR")
+        Form = StartForm()
+        Try
+            Assert.Equal("File", Run(Function() Form.ToolStripSplitButton1.Text))
+        Finally
+            CloseForm(Form)
+            Threading.Thread.CurrentThread.CurrentUICulture = UserCulture
+        End Try
+    End Sub
 End Class
