@@ -10,6 +10,7 @@ Public Class EditTests
     End Function
 
     Private Shared Sub Go(ByVal Form As Form1, ByVal Page As Integer)
+        Assert.True(WaitFor(Function() Settled(Form)))
         Run(Sub() Form.PdfControl1.DrawPDF(Page, ""))
     End Sub
 

@@ -157,11 +157,19 @@ Friend Module Ui
     ''' <summary>A Form1 started with a file on its command line, once it shows a page of its Pages and its thumbnails are made.</summary>
     Public Function OpenedForm(ByVal File As String, ByVal Pages As Integer) As Form1
         Dim Form As Form1 = StartForm(File)
-        Assert.True(WaitFor(Function() Form.PdfControl1.CurrentFile = File And Form.Pages.Text.EndsWith(" of " & Pages) And Not Form.BackgroundWorker1.IsBusy))
+        Assert.True(WaitFor(Function() Form.PdfControl1.CurrentFile = File And Form.Pages.Text.EndsWith(" of " & Pages) And Settled(Form)))
         Return Form
     End Function
 
     ''' <summary>Calls a control's own protected event method (OnClick, OnMouseDown ...), as a real input would.</summary>
+    ''' <summary>
+    ''' True when the form is neither opening a document nor making thumbnails. The form pumps messages
+    ''' (DoEvents) while it does, so a check run then could see it half done.
+    ''' </summary>
+    Public Function Settled(ByVal Form As Form1) As Boolean
+        Return Not Form.BackgroundWorker1.IsBusy AndAlso {"MakeThumpsLock", "LockThumbs", "OpeningDoc"}.All(Function(Name) CStr(Field(Form, Name)) = "")
+    End Function
+
     Public Sub Raise(ByVal Target As Control, ByVal Method As String, ByVal Args As EventArgs)
         Target.GetType().GetMethod(Method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Target, {Args})
     End Sub
@@ -172,7 +180,7 @@ Friend Module Ui
 
     ''' <summary>Right-clicks the thumbnail of a page, which opens the page menu for that page.</summary>
     Public Sub RightClickThumbnail(ByVal Form As Form1, ByVal Page As Integer)
-        Assert.True(WaitFor(Function() Thumbnails(Form).Count >= Page))
+        Assert.True(WaitFor(Function() Thumbnails(Form).Count >= Page And Settled(Form)))
         Run(Sub()
                 Dim Thumb = Thumbnails(Form).First(Function(T) T.Name = CStr(Page - 1))
                 Raise(Thumb, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
