@@ -2,7 +2,7 @@
 Public Class ViewerTests
 
     Private Shared Function Opened(ByVal Form As Form1, ByVal Pages As Integer) As Boolean
-        Return WaitFor(Function() Form.PdfControl1.Pages = Pages And Form.Pages.Text.EndsWith("of " & Pages))
+        Return WaitFor(Function() Form.PdfControl1.Pages = Pages And Form.Pages.Text.EndsWith("of " & Pages) And Settled(Form))
     End Function
 
     ''' <summary>The text of the page the view shows.</summary>
