@@ -9,9 +9,10 @@ if [ -z "${DISPLAY:-}" ]; then
     export DISPLAY=:99
     xdpyinfo >/dev/null 2>&1 || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 2; }
 fi
-if ! lpstat -r >/dev/null 2>&1; then
+# lpstat -r ends with 0 either way; only its text tells whether the scheduler runs.
+if ! lpstat -r 2>/dev/null | grep -q 'is running'; then
     cupsd
-    for i in 1 2 3 4 5 6 7 8 9 10; do lpstat -r >/dev/null 2>&1 && break; sleep 1; done
+    for i in 1 2 3 4 5 6 7 8 9 10; do lpstat -r 2>/dev/null | grep -q 'is running' && break; sleep 1; done
 fi
 if ! lpstat -p PDF >/dev/null 2>&1; then
     lpadmin -p PDF -v cups-pdf:/ -E -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null
