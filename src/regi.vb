@@ -62,8 +62,8 @@ Public Module regi
     End Property
 
     ''' <summary>
-    ''' Speaks PageToSpeak through the system voice, sentence by sentence, while Text2Speaklock is
-    ''' "true"; setting AbortSpeak stops it.
+    ''' Speaks PageToSpeak through the system voice; Text2Speaklock is "true" meanwhile, and setting
+    ''' AbortSpeak stops it.
     ''' </summary>
     Public Sub SpeakPage()
         Dim Voice As Object = Nothing

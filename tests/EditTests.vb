@@ -35,7 +35,7 @@ Public Class EditTests
             RightClickThumbnail(Form, 3)
             WithDialogs(Sub() Form.InsertDocumentToolStripMenuItem1.PerformClick(), FileAnswer(Form.OpenFileDialog1, Extra))
             Assert.Equal("1,-,2,1,1", Order(Form))
-            Assert.True(WaitFor(Function() Thumbnails(Form).Where(Function(T) T.Image IsNot Nothing).Count() = 5))
+            Assert.True(ThumbnailsLoaded(Form, 5))
         Finally
             CloseForm(Form)
         End Try
@@ -73,11 +73,11 @@ Public Class EditTests
         Try
             Run(Sub() Form.AppendNewPageToolStripMenuItem.PerformClick())
             Assert.Equal("1,2,-", Order(Form))
-            Assert.True(WaitFor(Function() Thumbnails(Form).Where(Function(T) T.Image IsNot Nothing).Count() = 3))
+            Assert.True(ThumbnailsLoaded(Form, 3))
             Go(Form, 2)
             Run(Sub() Form.InsertNewPageToolStripMenuItem1.PerformClick())
             Assert.Equal("1,-,2,-", Order(Form))
-            Assert.True(WaitFor(Function() Thumbnails(Form).Where(Function(T) T.Image IsNot Nothing).Count() = 4))
+            Assert.True(ThumbnailsLoaded(Form, 4))
         Finally
             CloseForm(Form)
         End Try
@@ -94,7 +94,7 @@ Public Class EditTests
             RightClickThumbnail(Form, 3)
             Run(Sub() Form.DeleteToolStripMenuItem1.PerformClick())
             Assert.Equal("1,3", Order(Form))
-            Assert.True(WaitFor(Function() Thumbnails(Form).Where(Function(T) T.Image IsNot Nothing).Count() = 2))
+            Assert.True(ThumbnailsLoaded(Form, 2))
             Assert.Equal(Keys.Delete, Run(Function() Form.DeleteToolStripMenuItem.ShortcutKeys))
         Finally
             CloseForm(Form)

@@ -67,10 +67,6 @@ Friend Module Ui
 
     ''' <summary>A field of an object, private ones included, looked up through its base classes.</summary>
     Public Function FieldOf(ByVal Target As Object, ByVal Name As String) As Object
-        Return Field(Target, Name)
-    End Function
-
-    Private Function Field(ByVal Target As Object, ByVal Name As String) As Object
         Dim Type As Type = Target.GetType()
         Do While Type IsNot Nothing
             Dim Info As FieldInfo = Type.GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
@@ -84,16 +80,16 @@ Friend Module Ui
     Public Function FileAnswer(ByVal Dialog As FileDialog, ByVal Path As String) As Func(Of Boolean)
         Dim Seen As DateTime = DateTime.MaxValue
         Return Function()
-                   Dim Shown As Form = TryCast(Field(Dialog, "form"), Form)
+                   Dim Shown As Form = TryCast(FieldOf(Dialog, "form"), Form)
                    If Shown Is Nothing OrElse Not Shown.Visible Then Return False
                    ' Mono's file dialog builds its thumbnails on a thread that fails if the dialog closes first.
                    If Seen = DateTime.MaxValue Then Seen = DateTime.Now
                    If DateTime.Now < Seen.AddSeconds(1.5) Then Return False
                    If Path Is Nothing Then
-                       DirectCast(Field(Dialog, "cancelButton"), Button).PerformClick()
+                       DirectCast(FieldOf(Dialog, "cancelButton"), Button).PerformClick()
                    Else
-                       DirectCast(Field(Dialog, "fileNameComboBox"), ComboBox).Text = Path
-                       DirectCast(Field(Dialog, "openSaveButton"), Button).PerformClick()
+                       DirectCast(FieldOf(Dialog, "fileNameComboBox"), ComboBox).Text = Path
+                       DirectCast(FieldOf(Dialog, "openSaveButton"), Button).PerformClick()
                    End If
                    Return True
                End Function
@@ -107,7 +103,7 @@ Friend Module Ui
                        Dim Buttons As New List(Of Button)
                        Dim Texts As New List(Of String)
                        Collect(Box, Buttons, Texts)
-                       LastDialogText = Box.Text & vbLf & String.Join(vbLf, Texts) & vbLf & CStr(Field(Box, "msgbox_text"))
+                       LastDialogText = Box.Text & vbLf & String.Join(vbLf, Texts) & vbLf & CStr(FieldOf(Box, "msgbox_text"))
                        For Each Control As Control In AllControls(Box)
                            If TypeOf Control Is TextBox AndAlso Text IsNot Nothing Then Control.Text = Text
                        Next
@@ -151,7 +147,7 @@ Friend Module Ui
 
     ''' <summary>The page that the page view shows.</summary>
     Public Function ViewPage(ByVal Form As Form1) As Integer
-        Return CInt(Field(Form.PdfControl1, "CurrentPage"))
+        Return CInt(FieldOf(Form.PdfControl1, "CurrentPage"))
     End Function
 
     ''' <summary>A Form1 started with a file on its command line, once it shows a page of its Pages and its thumbnails are made.</summary>
@@ -161,21 +157,26 @@ Friend Module Ui
         Return Form
     End Function
 
-    ''' <summary>Calls a control's own protected event method (OnClick, OnMouseDown ...), as a real input would.</summary>
     ''' <summary>
     ''' True when the form is neither opening a document nor making thumbnails. The form pumps messages
     ''' (DoEvents) while it does, so a check run then could see it half done.
     ''' </summary>
     Public Function Settled(ByVal Form As Form1) As Boolean
-        Return Not Form.BackgroundWorker1.IsBusy AndAlso {"MakeThumpsLock", "LockThumbs", "OpeningDoc"}.All(Function(Name) CStr(Field(Form, Name)) = "")
+        Return Not Form.BackgroundWorker1.IsBusy AndAlso {"MakeThumpsLock", "LockThumbs", "OpeningDoc"}.All(Function(Name) CStr(FieldOf(Form, Name)) = "")
     End Function
 
+    ''' <summary>Calls a control's own protected event method (OnClick, OnMouseDown ...), as a real input would.</summary>
     Public Sub Raise(ByVal Target As Control, ByVal Method As String, ByVal Args As EventArgs)
         Target.GetType().GetMethod(Method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Target, {Args})
     End Sub
 
     Public Function Thumbnails(ByVal Form As Form1) As List(Of SelravioPDFClass.MyPictureBox)
         Return Form.Panel1.Controls.OfType(Of SelravioPDFClass.MyPictureBox)().ToList()
+    End Function
+
+    ''' <summary>Waits until Count thumbnails show with their page's image.</summary>
+    Public Function ThumbnailsLoaded(ByVal Form As Form1, ByVal Count As Integer) As Boolean
+        Return WaitFor(Function() Thumbnails(Form).Where(Function(T) T.Visible And T.Image IsNot Nothing).Count() = Count)
     End Function
 
     ''' <summary>Right-clicks the thumbnail of a page, which opens the page menu for that page.</summary>
@@ -213,6 +214,7 @@ Friend Module Samples
     Private Function CreateFolder() As String
         Dim Path As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "cylenix-tests-" & Guid.NewGuid().ToString("N").Substring(0, 8))
         System.IO.Directory.CreateDirectory(Path)
+        ' A pdf object gives PDFsharp its font resolver, which MakePdf draws with.
         Dim Register As New SelravioPDFClass.pdf("")
         Return Path
     End Function

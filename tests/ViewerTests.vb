@@ -18,7 +18,7 @@ Public Class ViewerTests
             WithDialogs(Sub() Form.FileOpenToolStripMenuItem.PerformClick(), FileAnswer(Form.OpenFileDialog1, File))
             Assert.True(Opened(Form, 3))
             Assert.Contains("Page 1", ShownText(Form))
-            Assert.True(WaitFor(Function() Thumbnails(Form).Where(Function(T) T.Visible And T.Image IsNot Nothing).Count() = 3))
+            Assert.True(ThumbnailsLoaded(Form, 3))
             Dim Framed = Run(Function() Thumbnails(Form).Where(Function(T) T.WithBorder And T.BorderColor = Color.Red).Select(Function(T) T.Name).ToList())
             Assert.Equal({"0"}, Framed)
         Finally
@@ -140,7 +140,7 @@ Public Class ViewerTests
     Public Sub ThumbnailClickAndWheelMoveThroughTheDocument()
         Dim Form As Form1 = OpenedForm(MakePdf("thumbs.pdf", 6), 6)
         Try
-            Assert.True(WaitFor(Function() Thumbnails(Form).Where(Function(T) T.Image IsNot Nothing And T.Visible).Count() = 6))
+            Assert.True(ThumbnailsLoaded(Form, 6))
             Run(Sub() Raise(Thumbnails(Form)(4), "OnClick", EventArgs.Empty))
             Assert.Equal(5, ViewPage(Form))
             Assert.True(WaitFor(Function() Thumbnails(Form)(4).WithBorder And Not Thumbnails(Form)(0).WithBorder))

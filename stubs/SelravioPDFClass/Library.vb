@@ -82,10 +82,7 @@ Namespace SelravioPDFClass
                 Next
                 If G IsNot Nothing Then G.Dispose()
                 If Doc.PageCount = 0 Then Doc.AddPage()
-                Using Stream As New System.IO.MemoryStream()
-                    Doc.Save(Stream, False)
-                    Return Stream.ToArray()
-                End Using
+                Return SelravioPDFClass.pdf.ToBytes(Doc)
             End Using
         End Function
 

@@ -59,7 +59,7 @@ Namespace SelravioPDFClass
                 If value = "" Then
                     Doc.PDFFile = ""
                 Else
-                    Load(value)
+                    LoadFile(value)
                 End If
             End Set
         End Property
@@ -135,7 +135,7 @@ Namespace SelravioPDFClass
         End Property
 
         ''' <summary>Loads a file into the working document and tells whether it came encrypted.</summary>
-        Private Sub Load(ByVal File As String)
+        Private Sub LoadFile(ByVal File As String)
             Doc.PDFFile = File
             CurrentPage = If(Doc.Pages > 0, 1, 0)
             If Doc.Encrypted And Doc.Pages > 0 Then
@@ -186,7 +186,7 @@ Namespace SelravioPDFClass
 #Region "Showing"
         ''' <summary>Shows a page (1-based), loading File first when it names another document.</summary>
         Public Sub DrawPDF(ByVal Page As Integer, ByVal File As String)
-            If File <> "" AndAlso File <> Doc.PDFFile Then Load(File)
+            If File <> "" AndAlso File <> Doc.PDFFile Then LoadFile(File)
             If Doc.Pages = 0 Then Exit Sub
             CurrentPage = Math.Min(Math.Max(Page, 1), Doc.Pages)
             Redraw()

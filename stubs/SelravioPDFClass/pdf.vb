@@ -165,7 +165,7 @@ Namespace SelravioPDFClass
             Return PdfReader.Open(New System.IO.MemoryStream(Data), PdfDocumentOpenMode.Modify)
         End Function
 
-        Private Shared Function ToBytes(ByVal Doc As PdfDocument) As Byte()
+        Friend Shared Function ToBytes(ByVal Doc As PdfDocument) As Byte()
             Using Stream As New System.IO.MemoryStream()
                 Doc.Save(Stream, False)
                 Return Stream.ToArray()
