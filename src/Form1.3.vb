@@ -284,6 +284,8 @@ Partial Friend Class Form1
                     If MakeThumpsLock <> "true" And UseBookmarks = False Then
                         FromTimer = ""
                         FramePage = pageNumber - 1
+                        ' A new document's strip starts at its top, scroll bar and panel alike.
+                        VScrollBar1.Value = 1 : PanelScroll()
                         MakeThumbs()
                     End If
 

@@ -651,6 +651,7 @@ ende12:
             SpeakToolStripMenuItem.Enabled = False
             SpeakLoudToolStripMenuItem.Enabled = False
             Speak()
+            PrintPage = -1
         End If
         Err.Clear()
     End Sub
@@ -660,6 +661,7 @@ ende12:
             SpeakToolStripMenuItem.Enabled = False
             SpeakLoudToolStripMenuItem.Enabled = False
             Speak()
+            PrintPage = -1
         End If
         Err.Clear()
     End Sub

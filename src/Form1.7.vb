@@ -99,9 +99,8 @@ Partial Friend Class Form1
 
     Private Sub PdfControl1_PageChanged() Handles PdfControl1.PageChanged
         On Error Resume Next
-        ' Only pages strictly between 0 and Pages are handled: in a 10-page document CurrentPage 1
-        ' to 9 passes and 10 does not.
-        If CurrentPage > 0 And CurrentPage < PdfControl1.Pages Then
+        ' Pages 1 to Pages are handled: in a 10-page document CurrentPage 1 to 10 passes.
+        If CurrentPage > 0 And CurrentPage <= PdfControl1.Pages Then
             ' CancelAsync only requests a stop and does not wait; the DoEvents calls let pending
             ' messages run before the page is redrawn.
             If Me.BackgroundWorker1.IsBusy = True Then Me.BackgroundWorker1.CancelAsync() : Application.DoEvents()

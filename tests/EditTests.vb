@@ -180,6 +180,7 @@ Public Class EditTests
     Public Sub RichTextGoesIntoThePage()
         Dim Form As Form1 = OpenedForm(MakePdf("richtext.pdf", 2), 2)
         Try
+            Go(Form, 2)
             SelectArea(Form, New Rectangle(60, 250, 200, 60))
             Run(Sub() Form.AddRichTextToolStripMenuItem.PerformClick())
             Dim Box As RichTextBox = Run(Function() Form.PdfControl1.Controls.OfType(Of RichTextBox)().Single())
@@ -188,7 +189,11 @@ Public Class EditTests
                     Form.PdfControl1.Focus()
                     Raise(Form.PdfControl1, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                 End Sub)
-            Assert.True(WaitFor(Function() Form.PdfControl1.PageText(1, 0, 0, 0, 0).Contains("Typed words")))
+            Assert.True(WaitFor(Function() Form.PdfControl1.PageText(2, 0, 0, 0, 0).Contains("Typed words")))
+            ' The form's own copy, which the thumbnails are drawn from, has it too.
+            Using Copy = UglyToad.PdfPig.PdfDocument.Open(DirectCast(Run(Function() FieldOf(Form, "PDFVariant")), Byte()))
+                Assert.Contains("Typed", Copy.GetPage(2).Text)
+            End Using
             Run(Sub() Form.CopyTextToClipboardToolStripMenuItem.PerformClick())
             Assert.Contains("Typed words", Run(Function() Clipboard.GetText()))
         Finally

@@ -67,10 +67,14 @@ Public Class HostTests
             Assert.Contains("Page 2", Page.Single())
             Assert.Contains("Corner2", Page.Single())
             Assert.True(WaitFor(Function() CyleNix.regi.Text2Speaklock = "", 20000))
+            ' After a Speak Loud the next one reads the page shown, not the page spoken before.
+            Run(Sub() Form.PreviousPageToolStripMenuItem.PerformClick())
+            Assert.Contains("Page 1", Spoken(Sub() Run(Sub() Form.SpeakToolStripMenuItem.PerformClick())).Single())
+            Assert.True(WaitFor(Function() CyleNix.regi.Text2Speaklock = "", 20000))
             SelectArea(Form, New Rectangle(2, 2, 250, 180))
             Dim Region = Spoken(Sub() Run(Sub() Form.SpeakLoudToolStripMenuItem1.PerformClick()))
-            Assert.Contains("Page 2", Region.Single())
-            Assert.DoesNotContain("Corner2", Region.Single())
+            Assert.Contains("Page 1", Region.Single())
+            Assert.DoesNotContain("Corner1", Region.Single())
         Finally
             CloseForm(Form)
         End Try

@@ -148,6 +148,11 @@ Public Class ViewerTests
             Run(Sub() Raise(Form.Panel1, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 5, 5, -120)))
             Run(Sub() Raise(Form.Panel1, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 5, 5, -120)))
             Assert.True(Run(Function() Form.Panel1.Top) < Top)
+            ' Another document starts with its strip at the top, scroll bar and panel alike.
+            Dim Other As String = MakePdf("other.pdf", 7)
+            Run(Sub() Raise(Form.PdfControl1, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, {Other}), 0, 5, 5, DragDropEffects.Copy, DragDropEffects.Copy)))
+            Assert.True(Opened(Form, 7))
+            Assert.Equal({Top, 1}, Run(Function() {Form.Panel1.Top, Form.VScrollBar1.Value}))
         Finally
             CloseForm(Form)
         End Try
@@ -244,6 +249,10 @@ Public Class ViewerTests
     Public Sub NewFromClipboardSavesAndOpensTheRichText()
         Dim Form As Form1 = StartForm()
         Try
+            Dim Empty As String = PathOf("empty.pdf")
+            Run(Sub() Clipboard.Clear())
+            WithDialogs(Sub() Form.NewFromClipboardToolStripMenuItem.PerformClick(), FileAnswer(Form.SaveFileDialog1, Empty))
+            Assert.False(File.Exists(Empty))
             Run(Sub()
                     Dim Data As New DataObject()
                     Data.SetData(DataFormats.Rtf, "{\rtf1\ansi{\fonttbl\f0 Arial;}\f0 From the clipboard\par}")

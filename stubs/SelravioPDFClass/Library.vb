@@ -60,6 +60,8 @@ Namespace SelravioPDFClass
                     Plain = Box.Text
                 End Using
             End If
+            ' No text gives no bytes, which the form does not save.
+            If Plain.Trim() = "" Then Return New Byte() {}
             Fonts.Register()
             Using Doc As New PdfDocument()
                 Dim Font As New XFont("Arial", 11)
@@ -81,7 +83,6 @@ Namespace SelravioPDFClass
                     Next
                 Next
                 If G IsNot Nothing Then G.Dispose()
-                If Doc.PageCount = 0 Then Doc.AddPage()
                 Return SelravioPDFClass.pdf.ToBytes(Doc)
             End Using
         End Function
