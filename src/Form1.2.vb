@@ -542,9 +542,10 @@ Partial Friend Class Form1
     End Function
 
     ''' <summary>
-    ''' Copies the running executable's bytes to TargetExe, then appends the start marker, the
-    ''' serialized and encrypted document, and the end marker. It returns True only when all three
-    ''' appends succeed, and exceptions are swallowed, leaving False.
+    ''' Copies the running executable's bytes, less any document it already holds, to TargetExe,
+    ''' then appends the start marker, the serialized and encrypted document, and the end marker.
+    ''' It returns True only when all three appends succeed, and exceptions are swallowed, leaving
+    ''' False.
     ''' </summary>
     Private Function AttachPDF2Myself(ByVal PDFVariantbytes As Byte(), Optional ByVal TargetExe As String = "") As Boolean
         Dim res As Boolean = False
@@ -574,6 +575,10 @@ Partial Friend Class Form1
                     ' The source bytes always come from the running executable, not from
                     ' TargetExe.
                     Dim ExeBytes() As Byte = FileIO.File(regi.AppFilePath, False)
+                    ' A running copy that holds a document gives only its bytes before its start
+                    ' marker, so the new copy holds one marker pair: the new document's.
+                    str = StringHelper.ByteArrayToTextString(ExeBytes)
+                    If InStr(str, EmbeddedPDFStartMarker) > 0 Then ReDim Preserve ExeBytes(InStr(str, EmbeddedPDFStartMarker) - 2)
                     If ExeBytes.Length > 10 Then
                         Dim NewBytes() As Byte = SelravioPDFClass.sTripleDes.EnCrypt(SelravioPDFClass.Serializer.Serializer(PDFVariantbytes))
                         If NewBytes.Length > 10 Then

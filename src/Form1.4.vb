@@ -345,7 +345,7 @@ Partial Friend Class Form1
         On Error Resume Next
         Call PrintPDFDocument(PrintDocument, CurrentFile.Text)
         PrintDocument = Nothing
-        PrintToolStripMenuItem.Enabled = True
+        Me.Invoke(New MethodInvoker(Sub() PrintToolStripMenuItem.Enabled = True))
         Err.Clear()
     End Sub
 
@@ -415,8 +415,16 @@ Partial Friend Class Form1
         If Err.Number <> 0 Then Exit Sub
         MakeThumpsLock = "true"
         Application.DoEvents()
-        ' The old thumbnails and panel controls are discarded before Thumps is resized to the new
-        ' page count.
+        ' The old thumbnails, with their images, and the panel controls are discarded before
+        ' Thumps is resized to the new page count.
+        If Thumps IsNot Nothing Then
+            For Each OldThump As SelravioPDFClass.MyPictureBox In Thumps
+                If OldThump IsNot Nothing Then
+                    If OldThump.Image IsNot Nothing Then OldThump.Image.Dispose()
+                    OldThump.Dispose()
+                End If
+            Next
+        End If
         Thumps = Nothing
         Panel1.Controls.Clear()
         Thumps = Nothing
@@ -625,11 +633,14 @@ Partial Friend Class Form1
                 Next i
             End If
         End If
-        ToolStripProgressBar1.Value = ToolStripProgressBar1.Minimum
-        ToolStripProgressBar1.Visible = False
+        ' The progress bar belongs to the UI thread, so it is reset there.
+        Me.Invoke(New Action(Of ToolStripProgressBar)(Sub(ProgressBar)
+                                                          ProgressBar.Value = ProgressBar.Minimum
+                                                          ProgressBar.Visible = False
+                                                      End Sub), ToolStripProgressBar1)
         newPDF.CloseDocument()
-        newPDF = Nothing
         Runtime.InteropServices.Marshal.ReleaseComObject(newPDF)
+        newPDF = Nothing
         Err.Clear()
     End Sub
 

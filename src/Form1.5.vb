@@ -448,14 +448,17 @@ Partial Friend Class Form1
             If Not UseBookmarks Then
                 If Thumps(0) IsNot Nothing Then
                     ' Tears the thumbnails down from last to first: it detaches their handlers,
-                    ' drops their images and clears the array entries. The loop stops at the first
-                    ' entry whose handlers cannot be removed, for example an empty entry.
+                    ' disposes them and their images and clears the array entries. The loop stops
+                    ' at the first entry whose handlers cannot be removed, for example an empty
+                    ' entry.
                     For VScroll1Val As Integer = UBound(Thumps) To LBound(Thumps) Step -1
                         RemoveHandler Thumps(VScroll1Val).Click, AddressOf ClickThumps
                         RemoveHandler Thumps(VScroll1Val).MouseDown, AddressOf Thumps_MouseDown
                         RemoveHandler Thumps(VScroll1Val).MouseUp, AddressOf Thumps_MouseUp
                         If Err.Number <> 0 Then Exit For
+                        If Thumps(VScroll1Val).Image IsNot Nothing Then Thumps(VScroll1Val).Image.Dispose()
                         Thumps(VScroll1Val).Image = Nothing
+                        Thumps(VScroll1Val).Dispose()
                         Thumps(VScroll1Val) = Nothing
                     Next
                 End If
@@ -483,9 +486,10 @@ Partial Friend Class Form1
     End Sub
 
     ''' <summary>
-    ''' Copies the context-menu page to the clipboard with 600 as the second argument, then resets
-    ''' PrintPage. RefreshTimer is armed both before and after the copy. The second arm only takes
-    ''' effect if the timer stopped while the copy was running.
+    ''' Copies the context-menu page, or the current page when none is pending, to the clipboard
+    ''' with 600 as the second argument, then resets PrintPage. RefreshTimer is armed both before
+    ''' and after the copy. The second arm only takes effect if the timer stopped while the copy was
+    ''' running.
     ''' </summary>
     Private Sub CopyToClipboardToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyToClipboardToolStripMenuItem.Click
 
@@ -497,6 +501,7 @@ Partial Friend Class Form1
             RefreshTimer.Interval = 50
             RefreshTimer.Enabled = True
         End If
+        If PrintPage < 1 Then PrintPage = CurrentPage
         PdfControl1.CopyImage2Clipboard(PrintPage, 600)
         PrintPage = -1
         If Not RefreshTimer.Enabled Then
@@ -718,7 +723,9 @@ Partial Friend Class Form1
                         RemoveHandler Thumps(VScroll1Val).MouseDown, AddressOf Thumps_MouseDown
                         RemoveHandler Thumps(VScroll1Val).MouseUp, AddressOf Thumps_MouseUp
                         If Err.Number <> 0 Then Exit For
+                        If Thumps(VScroll1Val).Image IsNot Nothing Then Thumps(VScroll1Val).Image.Dispose()
                         Thumps(VScroll1Val).Image = Nothing
+                        Thumps(VScroll1Val).Dispose()
                         Thumps(VScroll1Val) = Nothing
                     Next
                 End If

@@ -102,7 +102,8 @@ Partial Class Form1
                     Dim Uiv As Integer = UBound(Thumps)
                     Dim ii As Integer
                     ' Walks from the last thumbnail to the first, detaching the three mouse
-                    ' handlers so discarded picture boxes no longer call back into the form.
+                    ' handlers so discarded picture boxes no longer call back into the form, and
+                    ' disposing each picture box and its image.
                     For ii = Uiv To LBound(Thumps) Step -1
                         RemoveHandler Thumps(ii).Click, AddressOf ClickThumps
                         RemoveHandler Thumps(ii).MouseDown, AddressOf Thumps_MouseDown
@@ -112,7 +113,9 @@ Partial Class Form1
                         ' error, and the loop stops at the first such gap.
                         If Err.Number <> 0 Then Exit For
 
+                        If Thumps(ii).Image IsNot Nothing Then Thumps(ii).Image.Dispose()
                         Thumps(ii).Image = Nothing
+                        Thumps(ii).Dispose()
                         Thumps(ii) = Nothing
                     Next ii
 
@@ -203,7 +206,9 @@ ende13:
 
                         If Err.Number <> 0 Then Exit For
 
+                        If Thumps(ii).Image IsNot Nothing Then Thumps(ii).Image.Dispose()
                         Thumps(ii).Image = Nothing
+                        Thumps(ii).Dispose()
                         Thumps(ii) = Nothing
                     Next ii
 
@@ -531,7 +536,9 @@ ende11:
                         RemoveHandler Thumps(ii).MouseUp, AddressOf Thumps_MouseUp
 
                         If Err.Number <> 0 Then Exit For
+                        If Thumps(ii).Image IsNot Nothing Then Thumps(ii).Image.Dispose()
                         Thumps(ii).Image = Nothing
+                        Thumps(ii).Dispose()
                         Thumps(ii) = Nothing
                     Next ii
 ende12:
@@ -712,7 +719,7 @@ ende12:
         If InStr(CurrentFile.Text, "\") = 0 Then
             If Trim(CurrentFile.Text) = "" Then
                 If InStr(My.Settings.LastPDFPath, "\") > 0 Then
-                    OpenFileDialog1.InitialDirectory = Strings.Left(My.Settings.LastPDFPath, Len(My.Settings.LastPDFPath) - Len(My.Settings.LastPDFPath))
+                    OpenFileDialog1.InitialDirectory = Strings.Left(My.Settings.LastPDFPath, InStrRev(My.Settings.LastPDFPath, "\"))
                 Else
                     OpenFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
                 End If

@@ -26,8 +26,9 @@ Partial Friend Class Form1
     Private ResourcePDF() As Byte
     ''' <summary>
     ''' These are the Windows message and command codes. WM_DROPFILES arrives when files are dropped
-    ''' on the window. WM_SYSCOMMAND carries a window-menu command, and its WParam is compared with
-    ''' the SC_ codes.
+    ''' on the window. WM_SYSCOMMAND carries a window-menu command, and its WParam, less the four
+    ''' low bits that Windows uses itself (a title-bar double-click sets them), is compared with the
+    ''' SC_ codes.
     ''' </summary>
     Const WM_DROPFILES As Integer = &H233
     Const WM_SYSCOMMAND As Integer = &H112
@@ -78,7 +79,7 @@ Partial Friend Class Form1
                 'Intercept System Command
                 wParam = m.WParam
                 'Intercept Minimize
-                If wParam.ToInt32() = SC_MINIMIZE Or m.WParam.ToInt32() = SC_MAXIMIZE Or m.WParam.ToInt32() = SC_RESTORE Then
+                If (wParam.ToInt32() And &HFFF0) = SC_MINIMIZE Or (m.WParam.ToInt32() And &HFFF0) = SC_MAXIMIZE Or (m.WParam.ToInt32() And &HFFF0) = SC_RESTORE Then
                     ' Setting Interval on a running timer would restart it. Checking Enabled first
                     ' stops repeated commands from delaying the refresh.
                     If RefreshTimer.Enabled = False Then
@@ -146,7 +147,7 @@ Partial Friend Class Form1
             0)
             Dim y As System.Text.StringBuilder
             'Retrieve dropped filename(s)
-            For IdxCount = 0 To FilesCount
+            For IdxCount = 0 To FilesCount - 1
                 y = New System.Text.StringBuilder(256)
                 DragQueryFile(m.WParam, IdxCount, y, 256)
                 rest = ""

@@ -79,12 +79,45 @@ Public Class ProgramTests
         Finally
             CloseForm(Form)
         End Try
+        ' The copy opens another document and saves it as an application in its turn.
+        Dim Other As String = MakePdf("second.pdf", 3)
+        Dim SecondCopy As String = PathOf("second.exe")
         Using Program As Process = Launch(Copy)
             Try
-                Assert.NotEqual("", FindWindow("Selravio PDF Viewer *mem"))
+                Dim Window As String = FindWindow("Selravio PDF Viewer *mem")
+                Assert.NotEqual("", Window)
+                For Press As Integer = 1 To 3
+                    Xdotool("windowfocus " & Window)
+                    Xdotool("key ctrl+o")
+                    If FindWindow("^Select a File$") <> "" Then Exit For
+                Next
+                Pause(1500)
+                Xdotool("type --delay 20 """ & WindowsPath(Other) & """")
+                Xdotool("key Return")
+                Assert.NotEqual("", FindWindow("Selravio PDF Viewer .*second.pdf"))
+                For Press As Integer = 1 To 3
+                    Xdotool("mousemove --window " & Window & " 25 12 click 1")
+                    Pause(1000)
+                    Xdotool("mousemove --window " & Window & " 120 146 click 1")
+                    If FindWindow("^Define a Filename$") <> "" Then Exit For
+                Next
+                Pause(1500)
+                Xdotool("type --delay 20 """ & SecondCopy & """")
+                Xdotool("key Return")
+                Assert.NotEqual("", FindWindow("^OK$"))
             Finally
                 Program.Kill()
             End Try
         End Using
+        ' The second copy holds the document it was made from, as its start reads it.
+        Dim Args As Object() = {Nothing, SecondCopy}
+        Run(Sub()
+                Using Reader As New Form1()
+                    GetType(Form1).GetMethod("ExtractPDFFromMyself", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Reader, Args)
+                End Using
+            End Sub)
+        Assert.NotNull(Args(0))
+        System.IO.File.WriteAllBytes(PathOf("second-embedded.pdf"), CType(Args(0), Byte()))
+        Assert.Equal(3, PageTexts(PathOf("second-embedded.pdf")).Count)
     End Sub
 End Class

@@ -208,6 +208,7 @@ Public Class ViewerTests
     Public Sub CopiesPutThePageOrTheSelectedTextOnTheClipboard()
         Dim Form As Form1 = OpenedForm(MakePdf("copy.pdf", 2), 2)
         Try
+            Run(Sub() Clipboard.Clear())
             Run(Sub() Form.CopyToClipboardToolStripMenuItem1.PerformClick())
             Assert.True(Run(Function() Clipboard.ContainsImage()))
             Run(Sub() Form.NextPageToolStripMenuItem.PerformClick())

@@ -537,9 +537,8 @@ Namespace SelravioPDFClass
             End Using
         End Function
 
-        ''' <summary>Puts a page's image on the clipboard; a page below 1 means the page shown.</summary>
+        ''' <summary>Puts a page's image on the clipboard.</summary>
         Public Sub CopyImage2Clipboard(ByVal Page As Integer, ByVal Dpi As Integer)
-            If Page < 1 Then Page = CurrentPage
             Dim Picture As Bitmap = Doc.PageImageAtDpi(Page, Dpi)
             If Picture IsNot Nothing Then Clipboard.SetImage(Picture)
         End Sub
