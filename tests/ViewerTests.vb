@@ -58,6 +58,8 @@ Public Class ViewerTests
         Dim File As String = MakePdf("twice.pdf", 2)
         Dim Form As Form1 = StartForm()
         Try
+            ' A click on the empty view, before any thumbnails exist, does nothing.
+            Run(Sub() Raise(Form.PdfControl1, "OnClick", EventArgs.Empty))
             WithDialogs(Sub() Raise(Form.PdfControl1, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 10, 10, 0)), FileAnswer(Form.OpenFileDialog1, Nothing))
             Assert.Equal("", Run(Function() Form.CurrentFile.Text & Form.PdfControl1.CurrentFile))
             WithDialogs(Sub() Raise(Form.PdfControl1, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 10, 10, 0)), FileAnswer(Form.OpenFileDialog1, File))
@@ -168,9 +170,12 @@ Public Class ViewerTests
             Dim Tree As SelravioPDFClass.PDFBookMarks = Run(Function() Form.Panel1.Controls.OfType(Of SelravioPDFClass.PDFBookMarks)().FirstOrDefault())
             Assert.NotNull(Tree)
             Assert.Equal({"Chapter 1", "Chapter 2", "Chapter 3"}, Run(Function() Tree.Nodes.Cast(Of TreeNode)().Select(Function(N) N.Text).ToArray()))
-            Run(Sub() Tree.SelectedNode = Tree.Nodes(2))
+            ' The counter is read as the selection leaves it, before any later redraw.
+            Assert.Equal("Page 3 of 3", Run(Function()
+                                                 Tree.SelectedNode = Tree.Nodes(2)
+                                                 Return Form.Pages.Text
+                                             End Function))
             Assert.Equal(3, ViewPage(Form))
-            Assert.Equal("Page 3 of 3", Run(Function() Form.Pages.Text))
             Run(Sub() Raise(Form.PdfControl1, "OnClick", EventArgs.Empty))
         Finally
             CloseForm(Form)
