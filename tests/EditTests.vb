@@ -1,4 +1,4 @@
-''' <summary>Jobs 16 to 21, 29 and 30: the page edits of the Document, Page>Edit, context and selection menus.</summary>
+''' <summary>The page edits of the Document, Page>Edit, context and selection menus.</summary>
 Public Class EditTests
 
     ''' <summary>The first words of each page of the working document ("1", "2", ... or "" for a blank page).</summary>

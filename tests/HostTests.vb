@@ -1,7 +1,7 @@
 Imports PdfSharp.Pdf
 Imports PdfSharp.Pdf.IO
 
-''' <summary>Jobs 14, 22, 26, 27: what the mail, speech, browser and reader stand-ins of the host receive.</summary>
+''' <summary>What the mail, speech, browser and reader stand-ins of the host receive.</summary>
 Public Class HostTests
 
     Private Shared Function HostFolder(ByVal Name As String) As String

@@ -1,4 +1,4 @@
-''' <summary>Jobs 9 and 10: printing through the dialog and straight to the default printer (cups-pdf writes ~/PDF).</summary>
+''' <summary>Printing through the dialog and straight to the default printer (cups-pdf writes ~/PDF).</summary>
 Public Class PrintTests
 
     Private Shared ReadOnly Printed As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")

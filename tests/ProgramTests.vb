@@ -1,4 +1,4 @@
-''' <summary>Jobs 3, 11, 13 and 15, run as the user runs them: the program in a process of its own.</summary>
+''' <summary>The command line, silent print, Exit, closing and Save as Application, run as the user runs them: the program in a process of its own.</summary>
 Public Class ProgramTests
 
     <Fact>

@@ -1,4 +1,4 @@
-''' <summary>Jobs 1, 12, 28: the start, the licence-gated save items, Import License.</summary>
+''' <summary>The start, the licence-gated save items, Import License.</summary>
 Public Class StartTests
 
     <Fact>

@@ -1,4 +1,4 @@
-''' <summary>Jobs 2 to 8, 13, 23 to 25 and 31: opening, navigating, reading, copying and saving.</summary>
+''' <summary>Opening, navigating, reading, copying and saving.</summary>
 Public Class ViewerTests
 
     Private Shared Function Opened(ByVal Form As Form1, ByVal Pages As Integer) As Boolean
