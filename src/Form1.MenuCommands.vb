@@ -112,7 +112,7 @@ Partial Friend Class Form1
             PdfControl1.DrawPDF(Me.CurrentPage, CurrentFile.Text)
             ' Thumps is zero-based while pages start at 1, so PrintPage 3 replaces Thumps(2), with
             ' an image half the width of Panel1.
-            If Me.PrintPage > 0 Then Me.Thumps(Me.PrintPage - 1).Image = PdfControl1.PDFImage(CLng(Me.Panel1.Width * 0.5), CLng(Me.CurrentPage))
+            If Me.PrintPage > 0 Then Me.Thumps(Me.PrintPage - 1).Image = PdfControl1.PDFImage(CLng(Me.Panel1.Width * 0.5), Me.CurrentPage)
             ' FromTimer is emptied before every MakeThumbs call in this file.
             If Not (Me.MakeThumpsLock = "true") Then Me.FromTimer = "" : Me.MakeThumbs()
             Application.DoEvents()
@@ -195,8 +195,7 @@ Partial Friend Class Form1
     ''' </summary>
     Private Sub NewFromClipboardToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles NewFromClipboardToolStripMenuItem.Click
         On Error Resume Next
-        ' ret holds the dialog result as an Integer; the value 1 equals DialogResult.OK.
-        Dim ret As Integer = -1
+        Dim ret As DialogResult
         If NewFromClipboardToolStripMenuItem.Enabled = True Then
             NewFromClipboardToolStripMenuItem.Enabled = False
             Me.Cursor = Cursors.WaitCursor
@@ -220,7 +219,7 @@ Partial Friend Class Form1
             Me.SaveFileDialog1.CheckPathExists = True
             Me.Cursor = Cursors.Default
             ret = SaveFileDialog1.ShowDialog
-            If ret = 1 Then
+            If ret = DialogResult.OK Then
                 Me.Cursor = Cursors.WaitCursor : Application.DoEvents()
                 ' Err is cleared so the next test sees only this step: if PF is Nothing, reading
                 ' its Length raises an error and Resume Next continues inside the If, so the
@@ -531,7 +530,7 @@ Partial Friend Class Form1
                         ' Thumps(PrintPage - 1) gets a fresh image.
                         If PdfControl1.SignDocument(Document2Sign, Me.SaveFileDialog1.FileName, Me.PrintPage, SignInvisible, SLeft, SigTop, SWidth, SHeight) = True Then
                             PdfControl1.DrawPDF(Me.PrintPage, Me.CurrentFile.Text)
-                            Me.Thumps(Me.PrintPage - 1).Image = PdfControl1.PDFImage(CLng(Me.Panel1.Width * 0.5), CLng(Me.PrintPage))
+                            Me.Thumps(Me.PrintPage - 1).Image = PdfControl1.PDFImage(CLng(Me.Panel1.Width * 0.5), Me.PrintPage)
                         End If
                     End If
                     ' The selection and PrintPage are reset whether or not the dialog was

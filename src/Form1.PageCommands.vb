@@ -259,7 +259,6 @@ Partial Friend Class Form1
             Err.Clear()
 
             num = InputBox(translate.translateit("Please enter new Page Number:"), translate.translateit("Page Number"), "", -1, -1)
-            num = CStr(num)
             ' For an invalid number, or the page already shown, nothing is drawn. RefreshTimer is
             ' only armed at 50 ms if it is not already running, so a pending countdown is not
             ' restarted.
@@ -353,10 +352,9 @@ Partial Friend Class Form1
                     SaveFileDialog1.DefaultExt = "pdf"
                     SaveFileDialog1.Filter = "PDF (*.pdf)|*.pdf|Image Files(*.bmp;*.jpg;*.gif;*.tiff;*.tif;*.fax;*.jpeg;*.png;*.wmf;*.emf;*.html)|*.bmp;*.jpg;*.gif;*.tiff;*.tif;*.fax;*.jpeg;*.png;*.wmf;*.emf;*.html"
                     SaveFileDialog1.FilterIndex = 1
-                    ' The value 1 converts to True for these Boolean dialog properties.
-                    SaveFileDialog1.RestoreDirectory = 1
-                    SaveFileDialog1.OverwritePrompt = 1
-                    SaveFileDialog1.CheckPathExists = 1
+                    SaveFileDialog1.RestoreDirectory = True
+                    SaveFileDialog1.OverwritePrompt = True
+                    SaveFileDialog1.CheckPathExists = True
                     res = SaveFileDialog1.ShowDialog
                     If res = Windows.Forms.DialogResult.OK Then
                         ' The extension is taken after the last dot, then trimmed and lower-cased,
@@ -653,7 +651,7 @@ Partial Friend Class Form1
         End If
         OpenFileDialog1.Filter = translate.translateit("Documents") + " (*.pdf;*.bmp;*.jpg;*.gif;*.tiff;*.tif;*.fax;*.jpeg;*.png;*.wmf;*.emf)|*.pdf;*.bmp;*.jpg;*.gif;*.tiff;*.tif;*.fax;*.jpeg;*.png;*.wmf;*.emf"
         OpenFileDialog1.FilterIndex = 1
-        OpenFileDialog1.RestoreDirectory = 1
+        OpenFileDialog1.RestoreDirectory = True
         Err.Clear()
         If (Me.BackgroundWorker1.IsBusy) Then
             Me.BackgroundWorker1.CancelAsync()
@@ -779,7 +777,7 @@ Partial Friend Class Form1
         End If
         OpenFileDialog1.Filter = translate.translateit("Documents") + " (*.pdf;*.bmp;*.jpg;*.gif;*.tiff;*.tif;*.fax;*.jpeg;*.png;*.wmf;*.emf)|*.pdf;*.bmp;*.jpg;*.gif;*.tiff;*.tif;*.fax;*.jpeg;*.png;*.wmf;*.emf"
         OpenFileDialog1.FilterIndex = 1
-        OpenFileDialog1.RestoreDirectory = 1
+        OpenFileDialog1.RestoreDirectory = True
         Err.Clear()
         If (Me.BackgroundWorker1.IsBusy) Then
             Me.BackgroundWorker1.CancelAsync()

@@ -278,7 +278,7 @@ ende11:
 
         ' With no page chosen from a menu, the page currently shown is copied.
         If PrintPage < 1 Then PrintPage = CurrentPage
-        PdfControl1.CopyPageAsText2Clipboard(CInt(PrintPage))
+        PdfControl1.CopyPageAsText2Clipboard(PrintPage)
         Application.DoEvents()
 
         CopyTextToClipboardToolStripMenuItem.Enabled = True

@@ -307,7 +307,7 @@ Partial Friend Class Form1
         If PrintWorker.IsBusy <> True Then
             PrintDocument = New System.Drawing.Printing.PrintDocument()
             ' The document name is the current page number as text, so page 7 gives "7".
-            PrintDocument.DocumentName = CStr(CInt(CurrentPage))
+            PrintDocument.DocumentName = CStr(CurrentPage)
             PrintDialog1.AllowPrintToFile = False
             PrintDialog1.AllowSelection = False
             ' The page range or current-page choice made in the dialog is stored in
