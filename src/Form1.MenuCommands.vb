@@ -78,13 +78,12 @@ Partial Friend Class Form1
         ' A PrintPage of 0 or -1 falls back to CurrentPage, so with -1 and page 4 showing, the box
         ' goes on page 4.
         If Me.PrintPage < 1 Then Me.PrintPage = Me.CurrentPage
-        ' The selection box is converted with CInt, which rounds halves to the even neighbour: a
-        ' width of 120.5 becomes 120 and 121.5 becomes 122.
-        Dim ts As RectangleF = Me.SelectionBox
         ' RT stays Nothing until AddRichTextBox hands back the box it placed; if it is still
         ' Nothing below, the calls on RT raise errors that Resume Next skips.
         Dim RT As RichTextBox = Nothing
-        PdfControl1.AddRichTextBox(Me.PrintPage, New Size(CInt(ts.Size.Width), CInt(ts.Size.Height)), New Point(CInt(ts.Location.X), CInt(ts.Location.Y)), RT)
+        ' The selection box is converted with CInt, which rounds halves to the even neighbour: a
+        ' width of 120.5 becomes 120 and 121.5 becomes 122.
+        PdfControl1.AddRichTextBox(Me.PrintPage, New Size(CInt(Me.SelectionBox.Size.Width), CInt(Me.SelectionBox.Size.Height)), New Point(CInt(Me.SelectionBox.Location.X), CInt(Me.SelectionBox.Location.Y)), RT)
         PdfControl1.ClearSelectionBox()
         PdfControl1.ClearCaches()
         Me.PrintPage = -1
@@ -396,7 +395,7 @@ Partial Friend Class Form1
     ''' </summary>
     Private Sub SaveAsExecutableToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveAsExecutableToolStripMenuItem.Click
         On Error Resume Next
-        Dim opnfile As Boolean = False, mboxresult As DialogResult = DialogResult.No
+        Dim mboxresult As DialogResult = DialogResult.No
         If SaveAsExecutableToolStripMenuItem.Enabled = True Then
             SaveAsExecutableToolStripMenuItem.Enabled = False
             ' Only an existing file qualifies: empty text, "mem", a name with no backslash or a
@@ -472,8 +471,7 @@ Partial Friend Class Form1
         If Me.SignDocumentToolStripMenuItem1.Enabled = True And regi.SelravioLibsInstalled = True Then
             Me.SignDocumentToolStripMenuItem1.Enabled = False
             ' The selection's edges go through CInt, so 10.5 becomes 10 and 11.5 becomes 12.
-            Dim ts As RectangleF = Me.SelectionBox
-            Me.SignDocument(Me.CurrentFile.Text, "", , CInt(ts.Left), CInt(ts.Top), CInt(ts.Width), CInt(ts.Height))
+            Me.SignDocument(Me.CurrentFile.Text, "", , CInt(Me.SelectionBox.Left), CInt(Me.SelectionBox.Top), CInt(Me.SelectionBox.Width), CInt(Me.SelectionBox.Height))
             Me.SignDocumentToolStripMenuItem1.Enabled = True
         End If
         System.Windows.Forms.Application.DoEvents()

@@ -134,7 +134,6 @@ Partial Friend Class Form1
         On Error Resume Next
 
         Dim pageNumber As Integer = 1
-        Dim origpass As String
         Dim token As String
         Dim origtoken As String
 
@@ -147,7 +146,6 @@ Partial Friend Class Form1
         PageDropDown.Visible = True
         If Not DoUnloadRightAway Then
             If File2Open <> "" Then
-                origpass = LCase(Split(File2Open, ".")(UBound(Split(File2Open, "."))))
                 Err.Clear()
                 Err.Clear()
                 ' Strings containing "/" and "mem" are accepted without a disk check. A missing
@@ -456,10 +454,6 @@ Partial Friend Class Form1
     End Sub
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         On Error Resume Next
-        ' Default window size of 640 by 400, used when the saved size is under 200 on either side.
-        Dim mysize As System.Drawing.Point
-        mysize.X = 640
-        mysize.Y = 400
 
         Set_CurrentDirectory("")
         ' In print-and-exit mode the window is hidden and the saved size and position are not
@@ -470,8 +464,9 @@ Partial Friend Class Form1
         Else
 
             My.Settings.Reload()
+            ' Default window size of 640 by 400, used when the saved size is under 200 on either side.
             If My.Settings.MainFormSize.X < 200 Or My.Settings.MainFormSize.Y < 200 Then
-                My.Settings.MainFormSize = mysize
+                My.Settings.MainFormSize = New System.Drawing.Point(640, 400)
                 My.Settings.MainFormWindowState = FormWindowState.Normal
                 My.Settings.Save()
             End If

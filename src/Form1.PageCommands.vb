@@ -185,18 +185,17 @@ Partial Friend Class Form1
     Private Sub PdfControl1_PDF_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PdfControl1.PDF_MouseUp
 
         On Error Resume Next
-        Dim A As Integer = CurrentPage
-        If A > 0 Then
+        If CurrentPage > 0 Then
             If e.Button = Windows.Forms.MouseButtons.Right Then
                 BookmarkedPage = -1
                 If UseBookmarks Then
-                    PrintPage = A
+                    PrintPage = CurrentPage
                     CalledPageMenuFromSideBar = False
                     PdfControl1.PageMenuPos = e.Location
                     PageMenu.Show(sender, e.Location)
                 Else
                     If Thumps(0) IsNot Nothing Then
-                        PrintPage = A
+                        PrintPage = CurrentPage
                         CalledPageMenuFromSideBar = False
                         PdfControl1.PageMenuPos = e.Location
                         PageMenu.Show(sender, e.Location)
@@ -561,8 +560,6 @@ Partial Friend Class Form1
 
         On Error Resume Next
 
-        Dim ch As Integer = CurrentPage
-
         NextPageToolStripMenuItem.Enabled = False
         BookmarkedPage = -1
         If Not DoUnloadRightAway Then
@@ -583,8 +580,6 @@ Partial Friend Class Form1
     Private Sub PreviousPageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PreviousPageToolStripMenuItem.Click
 
         On Error Resume Next
-
-        Dim ch As Integer = CurrentPage
 
         PreviousPageToolStripMenuItem.Enabled = False
         BookmarkedPage = -1

@@ -99,12 +99,11 @@ Partial Class Form1
                     ' With no first thumbnail there is nothing to detach, so teardown jumps
                     ' straight to clearing the array and panel.
                     If Thumps(0) Is Nothing Then GoTo ende13
-                    Dim Uiv As Integer = UBound(Thumps)
                     Dim ii As Integer
                     ' Walks from the last thumbnail to the first, detaching the three mouse
                     ' handlers so discarded picture boxes no longer call back into the form, and
                     ' disposing each picture box and its image.
-                    For ii = Uiv To LBound(Thumps) Step -1
+                    For ii = UBound(Thumps) To LBound(Thumps) Step -1
                         RemoveHandler Thumps(ii).Click, AddressOf ClickThumps
                         RemoveHandler Thumps(ii).MouseDown, AddressOf Thumps_MouseDown
                         RemoveHandler Thumps(ii).MouseUp, AddressOf Thumps_MouseUp
@@ -197,9 +196,8 @@ ende13:
 
                     If Thumps(0) Is Nothing Then GoTo ende11
 
-                    Dim Uiv As Integer = UBound(Thumps)
                     Dim ii As Integer
-                    For ii = Uiv To LBound(Thumps) Step -1
+                    For ii = UBound(Thumps) To LBound(Thumps) Step -1
                         RemoveHandler Thumps(ii).Click, AddressOf ClickThumps
                         RemoveHandler Thumps(ii).MouseDown, AddressOf Thumps_MouseDown
                         RemoveHandler Thumps(ii).MouseUp, AddressOf Thumps_MouseUp
@@ -270,8 +268,7 @@ ende11:
     ''' </summary>
     Private Sub CopyTextToClipboardToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyTextToClipboardToolStripMenuItem.Click
         On Error Resume Next
-        Dim ae As Boolean = CopyTextToClipboardToolStripMenuItem.Enabled
-        If ae = False Then Exit Sub
+        If CopyTextToClipboardToolStripMenuItem.Enabled = False Then Exit Sub
 
         Me.Cursor = Cursors.WaitCursor
         CopyTextToClipboardToolStripMenuItem.Enabled = False
@@ -493,8 +490,6 @@ ende11:
     Private Sub MovePageToToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MovePageToToolStripMenuItem.Click
         On Error Resume Next
         Dim Neueseite As Integer = 0
-        Dim mypic As SelravioPDFClass.MyPictureBox = New SelravioPDFClass.MyPictureBox
-        Dim Xdiff As Integer = -1
         MovePageToToolStripMenuItem.Enabled = False
         ' Stale errors are cleared so that Err.Number in the test below reflects only the InputBox
         ' conversion.
@@ -528,9 +523,8 @@ ende11:
                 If UseBookmarks = False Then
                     If Thumps(0) Is Nothing Then GoTo ende12
 
-                    Dim Uiv As Integer = UBound(Thumps)
                     Dim ii As Integer
-                    For ii = Uiv To LBound(Thumps) Step -1
+                    For ii = UBound(Thumps) To LBound(Thumps) Step -1
                         RemoveHandler Thumps(ii).Click, AddressOf ClickThumps
                         RemoveHandler Thumps(ii).MouseDown, AddressOf Thumps_MouseDown
                         RemoveHandler Thumps(ii).MouseUp, AddressOf Thumps_MouseUp
@@ -587,7 +581,6 @@ ende12:
     Private Sub Speak()
         Dim ii As Integer = -1
 
-        Dim Oldtext As String = ""
         Application.DoEvents()
 
         Try
@@ -746,8 +739,7 @@ ende12:
                 PdfControl1.DrawPDF(PrintPage, CurrentFile.Text)
                 ' The new thumbnail is rendered at half the panel width and replaces
                 ' Thumps(PrintPage - 1), which maps the 1-based page to the 0-based array.
-                Dim pix As Image = PdfControl1.PDFImage(CLng(Panel1.Width * 0.5), PrintPage)
-                Thumps(PrintPage - 1).Image = pix
+                Thumps(PrintPage - 1).Image = PdfControl1.PDFImage(CLng(Panel1.Width * 0.5), PrintPage)
             End If
             PdfControl1.ClearSelectionBox()
             PdfControl1.Refresh()
@@ -771,10 +763,8 @@ ende12:
         If CopyToolStripMenuItem.Enabled = False Then Exit Sub
         CopyToolStripMenuItem.Enabled = False
 
-        Dim Xasong As New System.Drawing.RectangleF
-        Xasong = SelectionBox
-        PdfControl1.CopyRegionAsText2Clipboard(PrintPage, CInt(Xasong.Left), CInt(Xasong.Top), _
-                CInt(Xasong.Width), CInt(Xasong.Height))
+        PdfControl1.CopyRegionAsText2Clipboard(PrintPage, CInt(SelectionBox.Left), CInt(SelectionBox.Top), _
+                CInt(SelectionBox.Width), CInt(SelectionBox.Height))
         PdfControl1.ClearSelectionBox()
         PdfControl1.Refresh()
         PrintPage = -1

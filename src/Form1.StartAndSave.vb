@@ -338,8 +338,7 @@ Partial Friend Class Form1
             ' A size smaller than 200 in either dimension resets it to 640x400 in the Normal
             ' state. For example, a saved 150x900 is replaced.
             If My.Settings.MainFormSize.X < 200 Or My.Settings.MainFormSize.Y < 200 Then
-                Dim pt1 As New Drawing.Point(640, 400)
-                My.Settings.MainFormSize = pt1
+                My.Settings.MainFormSize = New Drawing.Point(640, 400)
                 My.Settings.MainFormWindowState = System.Windows.Forms.FormWindowState.Normal
                 My.Settings.Save()
             End If
@@ -491,9 +490,6 @@ Partial Friend Class Form1
             ' These markers must match the ones AttachPDF2Myself writes.
             Dim EmbeddedPDFStartMarker As String = "@@alostart@@"
             Dim EmbeddedPDFEndMarker As String = "@@aloend@@"
-            ' convert the delimiter to a byte array
-            Dim StartMarkerBytes() As Byte = StringHelper.TextStringToByteArray(EmbeddedPDFStartMarker)
-            Dim EndMarkerBytes() As Byte = StringHelper.TextStringToByteArray(EmbeddedPDFEndMarker)
 
             Dim ExtractedBytes As Long = 0
             Dim TotalFileSize As Long = 0
@@ -648,7 +644,6 @@ Partial Friend Class Form1
     Private Sub SaveDecryptedToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveDecryptedToolStripMenuItem.Click
         On Error Resume Next
 
-        Dim OurSave As Boolean = False
         Dim result As DialogResult = Windows.Forms.DialogResult.No
 
         SaveDecryptedToolStripMenuItem.Enabled = False
@@ -682,15 +677,10 @@ Partial Friend Class Form1
                         ' Lets pending window messages run after the dialog closes, before the
                         ' save starts.
                         Application.DoEvents()
-                        If CalledByNormalSave Then
-                            OurSave = True
-                        Else
-                            OurSave = False
-                        End If
                         ' The third argument is True only for a normal save. CurrentFile.Text
                         ' changes to the new name only if SaveTo succeeds and the file exists
                         ' afterwards.
-                        If PdfControl1.SaveTo(SaveFileDialog1.FileName, True, OurSave) Then
+                        If PdfControl1.SaveTo(SaveFileDialog1.FileName, True, CalledByNormalSave) Then
                             If IO.File.Exists(SaveFileDialog1.FileName) Then
                                 CurrentFile.Text = SaveFileDialog1.FileName
                             End If

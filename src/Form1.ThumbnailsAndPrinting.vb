@@ -138,7 +138,6 @@ Partial Friend Class Form1
 
         element = CType(sender, SelravioPDFClass.MyPictureBox)
         TheIndex = CInt(element.Name)
-        Dim loc As Point
 
         If e.Button = MouseButtons.Right Then
             BookmarkedPage = -1
@@ -149,7 +148,7 @@ Partial Friend Class Form1
                 ' "print page" path uses it and then resets it to 0.
                 PrintPage = TheIndex + 1 'for context menu
                 CalledPageMenuFromSideBar = True
-                PdfControl1.PageMenuPos = loc
+                PdfControl1.PageMenuPos = Point.Empty
                 PageMenu.Show(CType(sender, Control), e.Location)
             End If
             ' The flag is cleared on every right-button release, whether or not the menu was
@@ -368,23 +367,16 @@ Partial Friend Class Form1
     Private Function PrintPDFDocument(ByVal TheDoc As System.Drawing.Printing.PrintDocument, Optional ByVal PDFDocumentPath As String = "") As Boolean
         On Error Resume Next
         PrintPDFDocument = False
-        Dim tmpDoc As System.Drawing.Printing.PrintDocument
 
         If PDFDocumentPath = "" Then PDFDocumentPath = CurrentFile.Text
-        ' TheDoc is passed ByVal, so setting it to Nothing affects only this local copy; the
-        ' caller's PrintDocument is untouched.
-        tmpDoc = TheDoc
-        TheDoc = Nothing
         If PDFDocumentPath <> "" Then
             If System.IO.File.Exists(PDFDocumentPath) = True Then
-                If tmpDoc Is Nothing Then
-                    tmpDoc = Nothing
+                If TheDoc Is Nothing Then
                     Exit Function
                 End If
-                PrintPDFDocument = PdfControl1.PrintPDFDocument(tmpDoc, PDFDocumentPath)
+                PrintPDFDocument = PdfControl1.PrintPDFDocument(TheDoc, PDFDocumentPath)
             End If
         End If
-        tmpDoc = Nothing
         Err.Clear()
     End Function
 

@@ -75,11 +75,9 @@ Partial Friend Class Form1
         If Not WndProcLock = "true" And Not ResizeLock = "true" And Not InPrinting = "true" Then
             WndProcLock = "true"
             If m.Msg = WM_SYSCOMMAND Then
-                Dim wParam As System.IntPtr
                 'Intercept System Command
-                wParam = m.WParam
                 'Intercept Minimize
-                If (wParam.ToInt32() And &HFFF0) = SC_MINIMIZE Or (m.WParam.ToInt32() And &HFFF0) = SC_MAXIMIZE Or (m.WParam.ToInt32() And &HFFF0) = SC_RESTORE Then
+                If (m.WParam.ToInt32() And &HFFF0) = SC_MINIMIZE Or (m.WParam.ToInt32() And &HFFF0) = SC_MAXIMIZE Or (m.WParam.ToInt32() And &HFFF0) = SC_RESTORE Then
                     ' Setting Interval on a running timer would restart it. Checking Enabled first
                     ' stops repeated commands from delaying the refresh.
                     If RefreshTimer.Enabled = False Then

@@ -47,8 +47,6 @@ Public Class mail
         Dim newMail As Object = Nothing
         Dim OLapp As Object = Nothing
         Dim MapiObj As Object = Nothing
-        Dim recip As Object = Nothing
-        Dim sFileName As String = ""
         Try
             ' Attaches to an Outlook instance that is already running; this throws when none is
             ' registered, leaving OLapp Nothing.
