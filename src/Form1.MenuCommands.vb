@@ -361,7 +361,7 @@ Partial Friend Class Form1
             If File.Exists(Me.CurrentFile.Text) = True Then
                 ' The form is sent to the back while the mail is prepared and brought to the front
                 ' after SendOutlookMail returns; all four arguments are empty strings.
-                OutlookMailToolStripMenuItem.Enabled = False : If Me.CurrentFile.Text <> "" Then If File.Exists(Me.CurrentFile.Text) = True Then Dim da As New mail : da.Mail_Subject = "Your PDF" : da.Mail_Attach = Me.CurrentFile.Text : Me.SendToBack() : da.SendOutlookMail("", "", "", "") : Me.BringToFront()
+                OutlookMailToolStripMenuItem.Enabled = False : If Me.CurrentFile.Text <> "" Then If File.Exists(Me.CurrentFile.Text) = True Then Dim NewMail As New mail : NewMail.Mail_Subject = "Your PDF" : NewMail.Mail_Attach = Me.CurrentFile.Text : Me.SendToBack() : NewMail.SendOutlookMail("", "", "", "") : Me.BringToFront()
             End If
             OutlookMailToolStripMenuItem.Enabled = True
         End If
@@ -370,11 +370,11 @@ Partial Friend Class Form1
 
     Private Sub ShowBookmarksToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowBookmarksToolStripMenuItem1.Click
         On Error Resume Next
-        ' stillbook keeps the state from before the toggle, so the rebuild below runs only when
+        ' WasChecked keeps the state from before the toggle, so the rebuild below runs only when
         ' the new state differs.
-        Dim stillbook As Boolean = Me.ShowBookmarksToolStripMenuItem1.Checked
+        Dim WasChecked As Boolean = Me.ShowBookmarksToolStripMenuItem1.Checked
         If Me.ShowBookmarksToolStripMenuItem1.Checked = False Then Me.ShowBookmarksToolStripMenuItem1.Checked = True : Me.UseBookmarks = True Else Me.ShowBookmarksToolStripMenuItem1.Checked = False : Me.UseBookmarks = False
-        If Not stillbook = Me.UseBookmarks Then
+        If Not WasChecked = Me.UseBookmarks Then
             If Me.BackgroundWorker1.IsBusy = True Then Me.BackgroundWorker1.CancelAsync() : Application.DoEvents()
             ' Bookmarks are used only when there are more than one: with a single bookmark the
             ' view falls back to thumbnails even though the item is checked.
@@ -395,7 +395,7 @@ Partial Friend Class Form1
     ''' </summary>
     Private Sub SaveAsExecutableToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveAsExecutableToolStripMenuItem.Click
         On Error Resume Next
-        Dim mboxresult As DialogResult = DialogResult.No
+        Dim result As DialogResult = DialogResult.No
         If SaveAsExecutableToolStripMenuItem.Enabled = True Then
             SaveAsExecutableToolStripMenuItem.Enabled = False
             ' Only an existing file qualifies: empty text, "mem", a name with no backslash or a
@@ -415,8 +415,8 @@ Partial Friend Class Form1
                         Me.SaveFileDialog1.RestoreDirectory = True
                         Me.SaveFileDialog1.OverwritePrompt = True
                         Me.SaveFileDialog1.CheckPathExists = True
-                        mboxresult = Me.SaveFileDialog1.ShowDialog
-                        If mboxresult = DialogResult.OK Then
+                        result = Me.SaveFileDialog1.ShowDialog
+                        If result = DialogResult.OK Then
                             Application.DoEvents()
                             Me.Cursor = Cursors.WaitCursor
                             ' Any existing target is deleted first; the overwrite prompt has
@@ -495,7 +495,7 @@ Partial Friend Class Form1
     ''' </summary>
     Private Sub SignDocument(ByVal Document2Sign As String, ByVal TargetDocument As String, Optional ByVal SignInvisible As Boolean = False, Optional ByVal SLeft As Integer = 0, Optional ByVal SigTop As Integer = 0, Optional ByVal SWidth As Integer = 0, Optional ByVal SHeight As Integer = 0)
         On Error Resume Next
-        Dim mboxresult As DialogResult = DialogResult.No
+        Dim result As DialogResult = DialogResult.No
         If Me.PrintPage < 1 Then Me.PrintPage = Me.CurrentPage
         ' An empty argument falls back to the current file, and a path that does not exist becomes
         ' empty, which ends the method.
@@ -521,8 +521,8 @@ Partial Friend Class Form1
                     Me.SaveFileDialog1.CheckPathExists = True
                     ' PrintPage is raised to at least 1 before signing, so the Thumps index below
                     ' is never negative.
-                    mboxresult = Me.SaveFileDialog1.ShowDialog() : If Me.PrintPage < 1 Then Me.PrintPage = 1
-                    If mboxresult = DialogResult.OK Then
+                    result = Me.SaveFileDialog1.ShowDialog() : If Me.PrintPage < 1 Then Me.PrintPage = 1
+                    If result = DialogResult.OK Then
                         Application.DoEvents()
                         ' On success the page is drawn again from CurrentFile.Text, and
                         ' Thumps(PrintPage - 1) gets a fresh image.

@@ -46,23 +46,23 @@ Partial Friend Class Form1
     Private Sub BookmarkPageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BookmarkPageToolStripMenuItem.Click
 
         On Error Resume Next
-        Dim a As String = ""
+        Dim token As String = ""
         Dim key As RegistryKey
         If CurrentFile.Text <> "" And PrintPage > 0 Then
-            a = Trim(LCase(CurrentFile.Text))
+            token = Trim(LCase(CurrentFile.Text))
             ' Assigning the Integer hash to a String stores its decimal text, and a negative hash
             ' keeps its leading minus sign.
-            a = a.GetHashCode
-            If File.Exists(CurrentFile.Text) And a <> "" Then
+            token = token.GetHashCode
+            If File.Exists(CurrentFile.Text) And token <> "" Then
                 ' CreateSubKey opens the key under the current user's hive, or creates it if it is
                 ' missing.
                 key = Registry.CurrentUser.CreateSubKey("Software\Selravio\PDFViewer\Bookmarks")
                 If PrintPage > 1 Then
-                    key.SetValue(a, PrintPage)
+                    key.SetValue(token, PrintPage)
                 Else
                     ' DeleteValue throws when no entry exists. On Error Resume Next swallows that,
                     ' so Flush and Close still run.
-                    key.DeleteValue(a)
+                    key.DeleteValue(token)
                 End If
                 key.Flush()
                 key.Close()
@@ -82,15 +82,15 @@ Partial Friend Class Form1
     Private Sub BookmarkPageToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BookmarkPageToolStripMenuItem1.Click
 
         On Error Resume Next
-        Dim a As String = ""
+        Dim token As String = ""
         Dim key As RegistryKey
         If CurrentFile.Text <> "" And CurrentPage > 0 Then
-            a = Trim(LCase(CurrentFile.Text))
-            a = a.GetHashCode
-            If File.Exists(CurrentFile.Text) And a <> "" Then
+            token = Trim(LCase(CurrentFile.Text))
+            token = token.GetHashCode
+            If File.Exists(CurrentFile.Text) And token <> "" Then
                 key = Registry.CurrentUser.CreateSubKey("Software\Selravio\PDFViewer\Bookmarks")
                 If CurrentPage > 1 Then
-                    key.SetValue(a, CurrentPage)
+                    key.SetValue(token, CurrentPage)
                 End If
                 key.Flush()
                 key.Close()
@@ -126,12 +126,12 @@ Partial Friend Class Form1
     Private Sub OpenInAdobeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenInAdobeToolStripMenuItem.Click
 
         On Error Resume Next
-        Dim oHelp As New Process
+        Dim Reader As New Process
         If CurrentFile.Text <> "" And CurrentPage > 0 Then
             If File.Exists(CurrentFile.Text) Then
-                oHelp.StartInfo.Arguments = "/s /n /A " + Chr(34) + "page=" + CStr(CurrentPage) + Chr(34) + " " + Chr(34) + CurrentFile.Text + Chr(34)
-                oHelp.StartInfo.FileName = "AcroRd32.exe"
-                oHelp.Start()
+                Reader.StartInfo.Arguments = "/s /n /A " + Chr(34) + "page=" + CStr(CurrentPage) + Chr(34) + " " + Chr(34) + CurrentFile.Text + Chr(34)
+                Reader.StartInfo.FileName = "AcroRd32.exe"
+                Reader.Start()
             End If
         End If
         Err.Clear()
@@ -146,12 +146,12 @@ Partial Friend Class Form1
     Private Sub OpenInAdobeToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenInAdobeToolStripMenuItem1.Click
 
         On Error Resume Next
-        Dim oHelp As New Process
+        Dim Reader As New Process
         If CurrentFile.Text <> "" And PrintPage > 0 Then
             If File.Exists(CurrentFile.Text) Then
-                oHelp.StartInfo.Arguments = "/s /n /A " + Chr(34) + "page=" + CStr(PrintPage) + Chr(34) + " " + Chr(34) + CurrentFile.Text + Chr(34)
-                oHelp.StartInfo.FileName = "AcroRd32.exe"
-                oHelp.Start()
+                Reader.StartInfo.Arguments = "/s /n /A " + Chr(34) + "page=" + CStr(PrintPage) + Chr(34) + " " + Chr(34) + CurrentFile.Text + Chr(34)
+                Reader.StartInfo.FileName = "AcroRd32.exe"
+                Reader.Start()
             End If
         End If
         PrintPage = 0
@@ -448,15 +448,15 @@ Partial Friend Class Form1
                     ' disposes them and their images and clears the array entries. The loop stops
                     ' at the first entry whose handlers cannot be removed, for example an empty
                     ' entry.
-                    For VScroll1Val As Integer = UBound(Thumps) To LBound(Thumps) Step -1
-                        RemoveHandler Thumps(VScroll1Val).Click, AddressOf ClickThumps
-                        RemoveHandler Thumps(VScroll1Val).MouseDown, AddressOf Thumps_MouseDown
-                        RemoveHandler Thumps(VScroll1Val).MouseUp, AddressOf Thumps_MouseUp
+                    For Index As Integer = UBound(Thumps) To LBound(Thumps) Step -1
+                        RemoveHandler Thumps(Index).Click, AddressOf ClickThumps
+                        RemoveHandler Thumps(Index).MouseDown, AddressOf Thumps_MouseDown
+                        RemoveHandler Thumps(Index).MouseUp, AddressOf Thumps_MouseUp
                         If Err.Number <> 0 Then Exit For
-                        If Thumps(VScroll1Val).Image IsNot Nothing Then Thumps(VScroll1Val).Image.Dispose()
-                        Thumps(VScroll1Val).Image = Nothing
-                        Thumps(VScroll1Val).Dispose()
-                        Thumps(VScroll1Val) = Nothing
+                        If Thumps(Index).Image IsNot Nothing Then Thumps(Index).Image.Dispose()
+                        Thumps(Index).Image = Nothing
+                        Thumps(Index).Dispose()
+                        Thumps(Index) = Nothing
                     Next
                 End If
                 Err.Clear()
@@ -711,15 +711,15 @@ Partial Friend Class Form1
             If Not UseBookmarks Then
                 Err.Clear()
                 If Thumps(0) IsNot Nothing Then
-                    For VScroll1Val As Integer = UBound(Thumps) To LBound(Thumps) Step -1
-                        RemoveHandler Thumps(VScroll1Val).Click, AddressOf ClickThumps
-                        RemoveHandler Thumps(VScroll1Val).MouseDown, AddressOf Thumps_MouseDown
-                        RemoveHandler Thumps(VScroll1Val).MouseUp, AddressOf Thumps_MouseUp
+                    For Index As Integer = UBound(Thumps) To LBound(Thumps) Step -1
+                        RemoveHandler Thumps(Index).Click, AddressOf ClickThumps
+                        RemoveHandler Thumps(Index).MouseDown, AddressOf Thumps_MouseDown
+                        RemoveHandler Thumps(Index).MouseUp, AddressOf Thumps_MouseUp
                         If Err.Number <> 0 Then Exit For
-                        If Thumps(VScroll1Val).Image IsNot Nothing Then Thumps(VScroll1Val).Image.Dispose()
-                        Thumps(VScroll1Val).Image = Nothing
-                        Thumps(VScroll1Val).Dispose()
-                        Thumps(VScroll1Val) = Nothing
+                        If Thumps(Index).Image IsNot Nothing Then Thumps(Index).Image.Dispose()
+                        Thumps(Index).Image = Nothing
+                        Thumps(Index).Dispose()
+                        Thumps(Index) = Nothing
                     Next
                 End If
                 Err.Clear()

@@ -43,7 +43,7 @@ Partial Class Form1
     Private Sub MovePageUpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MovePageUpToolStripMenuItem.Click
         On Error Resume Next
         Dim mypic As SelravioPDFClass.MyPictureBox = New SelravioPDFClass.MyPictureBox
-        Dim Xdiff As Integer = -1
+        Dim Gap As Integer = -1
 
         MovePageUpToolStripMenuItem.Enabled = False
         ' PrintPage is -1 when no context menu picked a page, so the target falls back to
@@ -64,9 +64,9 @@ Partial Class Form1
                     mypic.Image = Thumps(PrintPage - 2).Image
                     mypic.Width = Thumps(PrintPage - 2).Width
                     mypic.Height = Thumps(PrintPage - 2).Height
-                    ' Xdiff is the vertical gap below the upper thumbnail. Example: upper Top 10
-                    ' and Height 100, lower Top 120, so Xdiff is 10.
-                    Xdiff = Thumps(PrintPage - 1).Top - Thumps(PrintPage - 2).Top - Thumps(PrintPage - 2).Height
+                    ' Gap is the vertical space below the upper thumbnail. Example: upper Top 10
+                    ' and Height 100, lower Top 120, so Gap is 10.
+                    Gap = Thumps(PrintPage - 1).Top - Thumps(PrintPage - 2).Top - Thumps(PrintPage - 2).Height
                     Thumps(PrintPage - 2).Image = Thumps(PrintPage - 1).Image
                     Thumps(PrintPage - 2).Height = Thumps(PrintPage - 1).Height
                     Thumps(PrintPage - 2).Width = Thumps(PrintPage - 1).Width
@@ -76,7 +76,7 @@ Partial Class Form1
                     ' The lower thumbnail is repositioned so the original gap is kept after the
                     ' heights swap. With the example above and a new upper height of 80, the lower
                     ' Top becomes 10 + 80 + 10 = 100.
-                    Thumps(PrintPage - 1).Top = Thumps(PrintPage - 2).Top + Thumps(PrintPage - 2).Height + Xdiff
+                    Thumps(PrintPage - 1).Top = Thumps(PrintPage - 2).Top + Thumps(PrintPage - 2).Height + Gap
 
                     ' The last password is applied again before the modified document is read back
                     ' from the control.
@@ -98,7 +98,7 @@ Partial Class Form1
 
                     ' With no first thumbnail there is nothing to detach, so teardown jumps
                     ' straight to clearing the array and panel.
-                    If Thumps(0) Is Nothing Then GoTo ende13
+                    If Thumps(0) Is Nothing Then GoTo ThumbsReleased
                     Dim ii As Integer
                     ' Walks from the last thumbnail to the first, detaching the three mouse
                     ' handlers so discarded picture boxes no longer call back into the form, and
@@ -118,7 +118,7 @@ Partial Class Form1
                         Thumps(ii) = Nothing
                     Next ii
 
-ende13:
+ThumbsReleased:
                     Err.Clear()
                     ' The array and all panel children are dropped together, so MakeThumbs starts
                     ' from an empty sidebar.
@@ -159,7 +159,7 @@ ende13:
     Private Sub MovePageDownToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MovePageDownToolStripMenuItem.Click
         On Error Resume Next
         Dim mypic As SelravioPDFClass.MyPictureBox = New SelravioPDFClass.MyPictureBox
-        Dim Xdiff As Integer = -1
+        Dim Gap As Integer = -1
         MovePageDownToolStripMenuItem.Enabled = False
 
         If PrintPage < 1 Then PrintPage = CurrentPage
@@ -174,14 +174,14 @@ ende13:
                     mypic.Height = Thumps(PrintPage).Height
                     ' Gap between the current thumbnail's bottom and the next one's top, kept when
                     ' the lower thumbnail is repositioned.
-                    Xdiff = Thumps(PrintPage).Top - Thumps(PrintPage - 1).Top - Thumps(PrintPage - 1).Height
+                    Gap = Thumps(PrintPage).Top - Thumps(PrintPage - 1).Top - Thumps(PrintPage - 1).Height
                     Thumps(PrintPage).Image = Thumps(PrintPage - 1).Image
                     Thumps(PrintPage).Height = Thumps(PrintPage - 1).Height
                     Thumps(PrintPage).Width = Thumps(PrintPage - 1).Width
                     Thumps(PrintPage - 1).Image = mypic.Image
                     Thumps(PrintPage - 1).Height = mypic.Height
                     Thumps(PrintPage - 1).Width = mypic.Width
-                    Thumps(PrintPage).Top = Thumps(PrintPage - 1).Top + Thumps(PrintPage - 1).Height + Xdiff
+                    Thumps(PrintPage).Top = Thumps(PrintPage - 1).Top + Thumps(PrintPage - 1).Height + Gap
 
                     If LastPass <> "" Then
                         PdfControl1.PDFPass = LastPass
@@ -194,7 +194,7 @@ ende13:
                         Application.DoEvents()
                     End If
 
-                    If Thumps(0) Is Nothing Then GoTo ende11
+                    If Thumps(0) Is Nothing Then GoTo ThumbsReleased
 
                     Dim ii As Integer
                     For ii = UBound(Thumps) To LBound(Thumps) Step -1
@@ -210,7 +210,7 @@ ende13:
                         Thumps(ii) = Nothing
                     Next ii
 
-ende11:
+ThumbsReleased:
                     Err.Clear()
                     Thumps = Nothing
                     Panel1.Controls.Clear()
@@ -350,15 +350,15 @@ ende11:
     ''' </summary>
     Private Sub Panel1_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseWheel
         On Error Resume Next
-        Dim Anzzahl As Integer = 0
+        Dim ThumbCount As Integer = 0
         If CurrentFile.Text <> "" Then
             If DoUnloadRightAway = True Then Exit Sub
             Err.Clear()
             ' Length on a Nothing array raises an error, which is caught here and turned into a
             ' count of 0.
-            Anzzahl = Thumps.Length
-            If Err.Number <> 0 Then Anzzahl = 0
-            If Anzzahl > 3 Then
+            ThumbCount = Thumps.Length
+            If Err.Number <> 0 Then ThumbCount = 0
+            If ThumbCount > 3 Then
                 ' A negative Delta means the wheel rolled toward the user, which moves one step
                 ' down the strip.
                 If e.Delta < 0 Then
@@ -521,7 +521,7 @@ ende11:
                 ' In bookmark mode the thumbnail strip is not shown, so only caches and the
                 ' refresh timer are handled.
                 If UseBookmarks = False Then
-                    If Thumps(0) Is Nothing Then GoTo ende12
+                    If Thumps(0) Is Nothing Then GoTo ThumbsReleased
 
                     Dim ii As Integer
                     For ii = UBound(Thumps) To LBound(Thumps) Step -1
@@ -535,7 +535,7 @@ ende11:
                         Thumps(ii).Dispose()
                         Thumps(ii) = Nothing
                     Next ii
-ende12:
+ThumbsReleased:
                     Err.Clear()
                     Thumps = Nothing
                     Panel1.Controls.Clear()
@@ -703,10 +703,10 @@ ende12:
         If PlaceImageToolStripMenuItem.Enabled = False Then Exit Sub
         PlaceImageToolStripMenuItem.Enabled = False
 
-        Dim Xasong As New System.Drawing.RectangleF
+        Dim TargetBox As New System.Drawing.RectangleF
         ' The rectangle is copied before the file dialog opens, so a selection changed during the
         ' dialog does not move the image.
-        Xasong = SelectionBox
+        TargetBox = SelectionBox
 
         OpenFileDialog1.Title = translate.translateit("Select a File")
         If InStr(CurrentFile.Text, "\") = 0 Then
@@ -734,8 +734,8 @@ ende12:
             Application.DoEvents()
             ' The rectangle is converted to integers with CInt, which rounds to the nearest value.
             ' Scaled is passed through unchanged.
-            If PdfControl1.Addimage(OpenFileDialog1.FileName, PrintPage, CInt(Xasong.Left), CInt(Xasong.Top), _
-                    CInt(Xasong.Width), CInt(Xasong.Height), Scaled) Then
+            If PdfControl1.Addimage(OpenFileDialog1.FileName, PrintPage, CInt(TargetBox.Left), CInt(TargetBox.Top), _
+                    CInt(TargetBox.Width), CInt(TargetBox.Height), Scaled) Then
                 PdfControl1.DrawPDF(PrintPage, CurrentFile.Text)
                 ' The new thumbnail is rendered at half the panel width and replaces
                 ' Thumps(PrintPage - 1), which maps the 1-based page to the 0-based array.

@@ -162,14 +162,14 @@ Partial Friend Class Form1
     ''' </summary>
     Private Sub MakeThumps()
         On Error Resume Next
-        Dim tmp As Integer
+        Dim Gap As Integer
         Dim iTop As Integer
         Dim i As Long
-        tmp = ToolStrip1.Height
+        Gap = ToolStrip1.Height
         ' The first thumbnail sits two toolbar heights down, and each later one sits one toolbar
         ' height below the previous. For example, with a 25 px toolbar the first is at 50, and a
         ' 130 px image puts the next at 50 + 130 + 25 = 205.
-        iTop = tmp * 2
+        iTop = Gap * 2
 
         If DoUnloadRightAway = False Then
             ' MakeThumpsLock is the same guard MakeThumbs checks, so the two builders never fill
@@ -207,13 +207,13 @@ Partial Friend Class Form1
                             If Err.Number = 0 Then
                                 Thumps(i).Size = New Size(Thumps(i).Image.Width, Thumps(i).Image.Height)
                                 Thumps(i).Left = CInt((Panel1.Width - Thumps(i).Width) / 2)
-                                iTop = Thumps(i).Top + Thumps(i).Height + tmp
+                                iTop = Thumps(i).Top + Thumps(i).Height + Gap
                                 Panel1.Height = iTop
                                 ' VStepSize is the average vertical distance per thumbnail, gap
-                                ' included, and PanelScroll uses it. Worked example: iTop 205, tmp
+                                ' included, and PanelScroll uses it. Worked example: iTop 205, Gap
                                 ' 25 and i = 0 give 180. A second 130 px image gives iTop 360 and
                                 ' (360 - 25) / 2 = 167.5, which CInt rounds to the even value 168.
-                                VStepSize = CInt((iTop - tmp) / (i + 1))
+                                VStepSize = CInt((iTop - Gap) / (i + 1))
                                 ' The scroll bar appears only when the thumbnails are taller than
                                 ' the area between the toolbar and the status strip. Its range
                                 ' holds one value per page, so each step moves one thumbnail.
@@ -386,10 +386,10 @@ Partial Friend Class Form1
     ''' </summary>
     Private Sub MakeThumbs()
         'used to create thumbnails for the side panel
-        Dim tmp As Integer
+        Dim Gap As Integer
         Dim iTop As Integer
-        tmp = ToolStrip1.Height
-        iTop = tmp * 2
+        Gap = ToolStrip1.Height
+        iTop = Gap * 2
 
         ' Nothing is built when bookmarks are in use, the form is unloading, thumbnails are
         ' locked, or no document or pages exist. It also skips when another build holds the lock,
@@ -545,12 +545,12 @@ Partial Friend Class Form1
     ''' </summary>
     Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         On Error Resume Next
-        Dim tmp As Integer
+        Dim Gap As Integer
         Dim iTop As Integer
         Dim newPDF As SelravioPDFClass.pdf
         Dim bFrameIt As Boolean
-        tmp = ToolStrip1.Height
-        iTop = tmp * 2
+        Gap = ToolStrip1.Height
+        iTop = Gap * 2
 
         If UseBookmarks = True Then Exit Sub
         newPDF = New SelravioPDFClass.pdf("")
@@ -576,30 +576,30 @@ Partial Friend Class Form1
             End If
         End If
         Err.Clear()
-        Dim bye As Integer
+        Dim PageCount As Integer
         Err.Clear()
         ' A failure reading the page count is treated as zero pages, so nothing is rendered.
-        bye = newPDF.Pages
+        PageCount = newPDF.Pages
         If Err.Number <> 0 Then
-            bye = 0
+            PageCount = 0
             Err.Clear()
         End If
-        If bye > 0 Then
+        If PageCount > 0 Then
             If Err.Number = 0 Then
-                Dim tmpBM As Bitmap = Nothing
+                Dim ThumbImage As Bitmap = Nothing
                 Dim i As Integer
-                For i = 0 To bye - 1
+                For i = 0 To PageCount - 1
                     Err.Clear()
                     ' Cancellation is checked before each page, so a cancel stops the loop at the
                     ' next page.
                     If BackgroundWorker1.CancellationPending = True Then
                         Exit For
                     End If
-                    tmpBM = Nothing
+                    ThumbImage = Nothing
                     Err.Clear()
-                    tmpBM = newPDF.PDFImage(CInt((Panel1.Width * 50) / 100), i + 1)
-                    If tmpBM Is Nothing Then Exit For
-                    If tmpBM.Width > 0 Then
+                    ThumbImage = newPDF.PDFImage(CInt((Panel1.Width * 50) / 100), i + 1)
+                    If ThumbImage Is Nothing Then Exit For
+                    If ThumbImage.Width > 0 Then
                         If Err.Number = 0 Then
                             ' FramePage is a zero-based index that is framed once and then reset
                             ' to -1. A value of 2 frames the third thumbnail.
@@ -611,11 +611,11 @@ Partial Friend Class Form1
                             End If
                             ' Invoke blocks until UpdateThumb has finished, so the Thumps(i).Top
                             ' read next is the position UpdateThumb just set.
-                            Me.Invoke(New Delegate_UpdateThumb(AddressOf UpdateThumb), Thumps(i), tmpBM, Panel1, iTop, VScrollBar1, bFrameIt, ToolStripProgressBar1, i, bye)
+                            Me.Invoke(New Delegate_UpdateThumb(AddressOf UpdateThumb), Thumps(i), ThumbImage, Panel1, iTop, VScrollBar1, bFrameIt, ToolStripProgressBar1, i, PageCount)
                             ' The next thumbnail goes one toolbar height below this one. VStepSize
                             ' uses the same average formula as MakeThumps.
-                            iTop = Thumps(i).Top + tmpBM.Height + tmp
-                            VStepSize = CInt((iTop - tmp) / (i + 1))
+                            iTop = Thumps(i).Top + ThumbImage.Height + Gap
+                            VStepSize = CInt((iTop - Gap) / (i + 1))
                         Else
                             Exit For
                         End If

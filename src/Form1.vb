@@ -134,7 +134,7 @@ Partial Friend Class Form1
     ''' </summary>
     Public Function PreFilterMessage(ByRef m As System.Windows.Forms.Message) As Boolean Implements System.Windows.Forms.IMessageFilter.PreFilterMessage
         On Error Resume Next
-        Dim rest As String = ""
+        Dim Extension As String = ""
 
         If m.Msg = WM_DROPFILES Then
             Dim FilesCount As Integer
@@ -143,19 +143,19 @@ Partial Friend Class Form1
             -1, _
             Nothing, _
             0)
-            Dim y As System.Text.StringBuilder
+            Dim DroppedFile As System.Text.StringBuilder
             'Retrieve dropped filename(s)
             For IdxCount = 0 To FilesCount - 1
-                y = New System.Text.StringBuilder(256)
-                DragQueryFile(m.WParam, IdxCount, y, 256)
-                rest = ""
+                DroppedFile = New System.Text.StringBuilder(256)
+                DragQueryFile(m.WParam, IdxCount, DroppedFile, 256)
+                Extension = ""
                 ' The extension is the text after the last dot, in lower case. Example:
                 ' "C:\Docs\Scan.Final.PDF" splits into three parts, and the last part gives "pdf".
                 ' A name with no dot yields the whole path, which matches no entry in the list.
-                rest = LCase(Split(y.ToString, ".")(UBound(Split(y.ToString, "."))))
-                If rest = "pdf" Or rest = "tif" Or rest = "rtf" Or rest = "jpg" Or rest = "bmp" Or rest = "txt" Or rest = "png" Or rest = "fax" Or rest = "tiff" Then
+                Extension = LCase(Split(DroppedFile.ToString, ".")(UBound(Split(DroppedFile.ToString, "."))))
+                If Extension = "pdf" Or Extension = "tif" Or Extension = "rtf" Or Extension = "jpg" Or Extension = "bmp" Or Extension = "txt" Or Extension = "png" Or Extension = "fax" Or Extension = "tiff" Then
                     If Not HandleDroppedFilesLock Then
-                        HandleDroppedFiles(y.ToString)
+                        HandleDroppedFiles(DroppedFile.ToString)
                         ' Only the first supported file is opened, and the remaining dropped files
                         ' are ignored.
                         Exit For
@@ -175,7 +175,7 @@ Partial Friend Class Form1
     ''' </summary>
     Public Sub HandleDroppedFiles(ByVal [file] As String)
         On Error Resume Next
-        Dim rest As String = ""
+        Dim Extension As String = ""
         Dim temp() As Byte = New Byte() {}
         ' The DoEvents calls below can process another drop. The lock makes such a nested call
         ' return without doing anything.
@@ -183,8 +183,8 @@ Partial Friend Class Form1
             HandleDroppedFilesLock = True
             If Len([file]) > 0 Then
                 If System.IO.File.Exists([file]) Then
-                    rest = LCase(Split([file], ".")(UBound(Split([file], "."))))
-                    If rest = "pdf" Or rest = "tif" Or rest = "rtf" Or rest = "jpg" Or rest = "bmp" Or rest = "txt" Or rest = "png" Or rest = "fax" Or rest = "tiff" Then
+                    Extension = LCase(Split([file], ".")(UBound(Split([file], "."))))
+                    If Extension = "pdf" Or Extension = "tif" Or Extension = "rtf" Or Extension = "jpg" Or Extension = "bmp" Or Extension = "txt" Or Extension = "png" Or Extension = "fax" Or Extension = "tiff" Then
                         Err.Clear()
                         'check if backgroundworker is still running
                         'if so, cancel it and wait some time for its completion, just to avoid unwanted events
