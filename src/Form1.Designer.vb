@@ -53,7 +53,7 @@ Partial Friend Class Form1
         Me.BookmarkPageToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.CopyToClipboardToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.CopyTextToClipboardToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.SaveAsTIFToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SavePageToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.PrintToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.OpenInAdobeToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripDropDownButton1 = New System.Windows.Forms.ToolStripDropDownButton()
@@ -94,7 +94,7 @@ Partial Friend Class Form1
         Me.BookmarkPageToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CopyToClipboardToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CopyAsTextToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.SaveAsTIFToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SavePageToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.OpenInAdobeToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.PrintPageToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SignDocumentToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem()
@@ -320,7 +320,7 @@ Partial Friend Class Form1
         'PageDropDown
         '
         Me.PageDropDown.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        Me.PageDropDown.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.EditToolStripMenuItem, Me.PreviousPageToolStripMenuItem, Me.NextPageToolStripMenuItem, Me.SpeakToolStripMenuItem, Me.BookmarkPageToolStripMenuItem1, Me.CopyToClipboardToolStripMenuItem1, Me.CopyTextToClipboardToolStripMenuItem, Me.SaveAsTIFToolStripMenuItem1, Me.PrintToolStripMenuItem1, Me.OpenInAdobeToolStripMenuItem})
+        Me.PageDropDown.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.EditToolStripMenuItem, Me.PreviousPageToolStripMenuItem, Me.NextPageToolStripMenuItem, Me.SpeakToolStripMenuItem, Me.BookmarkPageToolStripMenuItem1, Me.CopyToClipboardToolStripMenuItem1, Me.CopyTextToClipboardToolStripMenuItem, Me.SavePageToolStripMenuItem1, Me.PrintToolStripMenuItem1, Me.OpenInAdobeToolStripMenuItem})
         Me.PageDropDown.Image = CType(resources.GetObject("PageDropDown.Image"), System.Drawing.Image)
         Me.PageDropDown.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.PageDropDown.Name = "PageDropDown"
@@ -434,12 +434,12 @@ Partial Friend Class Form1
         Me.CopyTextToClipboardToolStripMenuItem.Size = New System.Drawing.Size(160, 22)
         Me.CopyTextToClipboardToolStripMenuItem.Text = "Copy as Text"
         '
-        'SaveAsTIFToolStripMenuItem1
+        'SavePageToolStripMenuItem1
         '
-        Me.SaveAsTIFToolStripMenuItem1.Image = My.Resources.Resources.Save
-        Me.SaveAsTIFToolStripMenuItem1.Name = "SaveAsTIFToolStripMenuItem1"
-        Me.SaveAsTIFToolStripMenuItem1.Size = New System.Drawing.Size(160, 22)
-        Me.SaveAsTIFToolStripMenuItem1.Text = "Save Page"
+        Me.SavePageToolStripMenuItem1.Image = My.Resources.Resources.Save
+        Me.SavePageToolStripMenuItem1.Name = "SavePageToolStripMenuItem1"
+        Me.SavePageToolStripMenuItem1.Size = New System.Drawing.Size(160, 22)
+        Me.SavePageToolStripMenuItem1.Text = "Save Page"
         '
         'PrintToolStripMenuItem1
         '
@@ -573,7 +573,7 @@ Partial Friend Class Form1
         '
         'PageMenu
         '
-        Me.PageMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.EditToolStripMenuItem1, Me.PageUpToolStripMenuItem, Me.PageDownToolStripMenuItem, Me.SpeakLoudToolStripMenuItem, Me.BookmarkPageToolStripMenuItem, Me.CopyToClipboardToolStripMenuItem, Me.CopyAsTextToolStripMenuItem, Me.SaveAsTIFToolStripMenuItem, Me.OpenInAdobeToolStripMenuItem1, Me.PrintPageToolStripMenuItem, Me.SignDocumentToolStripMenuItem2})
+        Me.PageMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.EditToolStripMenuItem1, Me.PageUpToolStripMenuItem, Me.PageDownToolStripMenuItem, Me.SpeakLoudToolStripMenuItem, Me.BookmarkPageToolStripMenuItem, Me.CopyToClipboardToolStripMenuItem, Me.CopyAsTextToolStripMenuItem, Me.SavePageToolStripMenuItem, Me.OpenInAdobeToolStripMenuItem1, Me.PrintPageToolStripMenuItem, Me.SignDocumentToolStripMenuItem2})
         Me.PageMenu.Name = "PageMenu"
         Me.PageMenu.Size = New System.Drawing.Size(161, 246)
         '
@@ -684,12 +684,12 @@ Partial Friend Class Form1
         Me.CopyAsTextToolStripMenuItem.Size = New System.Drawing.Size(160, 22)
         Me.CopyAsTextToolStripMenuItem.Text = "Copy as Text"
         '
-        'SaveAsTIFToolStripMenuItem
+        'SavePageToolStripMenuItem
         '
-        Me.SaveAsTIFToolStripMenuItem.Image = My.Resources.Resources.Save
-        Me.SaveAsTIFToolStripMenuItem.Name = "SaveAsTIFToolStripMenuItem"
-        Me.SaveAsTIFToolStripMenuItem.Size = New System.Drawing.Size(160, 22)
-        Me.SaveAsTIFToolStripMenuItem.Text = "Save Page"
+        Me.SavePageToolStripMenuItem.Image = My.Resources.Resources.Save
+        Me.SavePageToolStripMenuItem.Name = "SavePageToolStripMenuItem"
+        Me.SavePageToolStripMenuItem.Size = New System.Drawing.Size(160, 22)
+        Me.SavePageToolStripMenuItem.Text = "Save Page"
         '
         'OpenInAdobeToolStripMenuItem1
         '

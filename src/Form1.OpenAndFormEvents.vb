@@ -364,8 +364,8 @@ Partial Friend Class Form1
     Private Sub PDF_Bookmarks_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs, ByVal myNode As SelravioPDFClass.myTreeNode)
         ' Any AfterSelect raised while this one is running is dropped, including one raised by
         ' setting Select_Node.
-        If TreeView1_AfterSelectLock = True Then Exit Sub
-        TreeView1_AfterSelectLock = True
+        If PDF_Bookmarks_AfterSelectLock = True Then Exit Sub
+        PDF_Bookmarks_AfterSelectLock = True
         Try
             If myNode.Page > 0 Then
                 PdfControl1.DrawPDF(myNode.Page, CurrentFile.Text)
@@ -396,7 +396,7 @@ Partial Friend Class Form1
         End Try
         ' The lock is released after the Try, and the empty Catch swallows every error, so an
         ' exception cannot leave the handler locked.
-        TreeView1_AfterSelectLock = False
+        PDF_Bookmarks_AfterSelectLock = False
     End Sub
 
     ''' <summary>

@@ -313,11 +313,11 @@ Partial Friend Class Form1
     ''' Forwards to the main save handler. That handler disables both save items while it runs, so
     ''' this check blocks a second run started from the other menu.
     ''' </summary>
-    Private Sub SaveAsTIFToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveAsTIFToolStripMenuItem1.Click
+    Private Sub SavePageToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SavePageToolStripMenuItem1.Click
 
         On Error Resume Next
-        If Me.SaveAsTIFToolStripMenuItem1.Enabled Then
-            Me.SaveAsTIFToolStripMenuItem_Click(sender, e)
+        If Me.SavePageToolStripMenuItem1.Enabled Then
+            Me.SavePageToolStripMenuItem_Click(sender, e)
         End If
         Err.Clear()
 
@@ -330,14 +330,14 @@ Partial Friend Class Form1
     ''' "mem" document it suggests "mem_3", and InitialDirectory is left empty because InStrRev
     ''' returns 0.
     ''' </summary>
-    Private Sub SaveAsTIFToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveAsTIFToolStripMenuItem.Click
+    Private Sub SavePageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SavePageToolStripMenuItem.Click
 
         On Error Resume Next
 
         On Error Resume Next
         Dim res As DialogResult = Windows.Forms.DialogResult.No
-        SaveAsTIFToolStripMenuItem.Enabled = False
-        SaveAsTIFToolStripMenuItem1.Enabled = False
+        SavePageToolStripMenuItem.Enabled = False
+        SavePageToolStripMenuItem1.Enabled = False
         If PrintPage < 1 Then
             PrintPage = CurrentPage
         End If
@@ -379,8 +379,8 @@ Partial Friend Class Form1
         ' reset.
         SaveFileDialog1.Filter = "PDF (*.pdf)|*.pdf"
 
-        SaveAsTIFToolStripMenuItem1.Enabled = True
-        SaveAsTIFToolStripMenuItem.Enabled = True
+        SavePageToolStripMenuItem1.Enabled = True
+        SavePageToolStripMenuItem.Enabled = True
         Err.Clear()
 
     End Sub

@@ -26,7 +26,7 @@ Partial Friend Class Form1
     ''' constructor restores.
     ''' </summary>
     Private LicenseKey As String = ""
-    Dim FramePage As Integer = -1 ' For mouse wheel scrolling DEBUG
+    Dim FramePage As Integer = -1 ' zero-based index of the thumbnail that the next rebuild frames
 
 
     Private BookmarkFile As String = ""
@@ -169,9 +169,9 @@ Partial Friend Class Form1
     Private SpeakSelection As Boolean = False
 #End Region
 
-#Region "TreeView1_AfterSelect"
+#Region "PDF_Bookmarks_AfterSelect"
 
-    Dim TreeView1_AfterSelectLock As Boolean = False
+    Dim PDF_Bookmarks_AfterSelectLock As Boolean = False
 
 #End Region
 

@@ -41,8 +41,8 @@ Partial Class Form1
     Friend WithEvents OpenInAdobeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents OpenInAdobeToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents OpenTimer As System.Windows.Forms.Timer
-    Friend WithEvents SaveAsTIFToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents SaveAsTIFToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SavePageToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SavePageToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DeleteToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents DeleteToolStripMenuItem1 As ToolStripMenuItem
 End Class

@@ -238,11 +238,11 @@ Public Class ViewerTests
         Try
             Run(Sub() Form.NextPageToolStripMenuItem.PerformClick())
             Dim OnePage As String = PathOf("page2.pdf"), Picture As String = PathOf("page2.png")
-            WithDialogs(Sub() Form.SaveAsTIFToolStripMenuItem1.PerformClick(), FileAnswer(Form.SaveFileDialog1, OnePage))
+            WithDialogs(Sub() Form.SavePageToolStripMenuItem1.PerformClick(), FileAnswer(Form.SaveFileDialog1, OnePage))
             Dim Texts = PageTexts(OnePage)
             Assert.Equal(1, Texts.Count)
             Assert.Contains("Page 2", Texts(0))
-            WithDialogs(Sub() Form.SaveAsTIFToolStripMenuItem1.PerformClick(), FileAnswer(Form.SaveFileDialog1, Picture))
+            WithDialogs(Sub() Form.SavePageToolStripMenuItem1.PerformClick(), FileAnswer(Form.SaveFileDialog1, Picture))
             Using Saved As New Bitmap(Picture)
                 Assert.True(Saved.Width > 2000)
             End Using
