@@ -60,7 +60,6 @@ Partial Friend Class Form1
             PdfControl1.ClearSelectionBox()
             PdfControl1.Refresh()
             Me.PrintPage = -1
-            Me.PrintPage = -1
         End If
         Err.Clear()
     End Sub

@@ -147,7 +147,6 @@ Partial Friend Class Form1
         If Not DoUnloadRightAway Then
             If File2Open <> "" Then
                 Err.Clear()
-                Err.Clear()
                 ' Strings containing "/" and "mem" are accepted without a disk check. A missing
                 ' local path falls back to the file already shown, so a bad name reopens the
                 ' current document.

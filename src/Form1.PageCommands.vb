@@ -333,8 +333,6 @@ Partial Friend Class Form1
     Private Sub SavePageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SavePageToolStripMenuItem.Click
 
         On Error Resume Next
-
-        On Error Resume Next
         Dim res As DialogResult = Windows.Forms.DialogResult.No
         SavePageToolStripMenuItem.Enabled = False
         SavePageToolStripMenuItem1.Enabled = False
